@@ -451,6 +451,75 @@ End Class
  System.Diagnostics.DebuggerStepThroughAttribute(),  _
  System.ComponentModel.DesignerCategoryAttribute("code"),  _
  System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://soap.example/PortalSOAP/1.0#")>  _
+Public Class Categories
+    
+    Private catnrField As String
+    
+    Private typeField As String
+    
+    Private nameField As String
+    
+    Private sortByField As String
+    
+    Private indexField As String
+    
+    '''<remarks/>
+    Public Property Catnr() As String
+        Get
+            Return Me.catnrField
+        End Get
+        Set
+            Me.catnrField = value
+        End Set
+    End Property
+    
+    '''<remarks/>
+    Public Property [Type]() As String
+        Get
+            Return Me.typeField
+        End Get
+        Set
+            Me.typeField = value
+        End Set
+    End Property
+    
+    '''<remarks/>
+    Public Property Name() As String
+        Get
+            Return Me.nameField
+        End Get
+        Set
+            Me.nameField = value
+        End Set
+    End Property
+    
+    '''<remarks/>
+    Public Property SortBy() As String
+        Get
+            Return Me.sortByField
+        End Get
+        Set
+            Me.sortByField = value
+        End Set
+    End Property
+    
+    '''<remarks/>
+    Public Property Index() As String
+        Get
+            Return Me.indexField
+        End Get
+        Set
+            Me.indexField = value
+        End Set
+    End Property
+End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.42"),  _
+ System.SerializableAttribute(),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://soap.example/PortalSOAP/1.0#")>  _
 Public Class Languagies
     
     ''' <summary>
