@@ -37,6 +37,12 @@ Partial Public Class sampleData
         End Set
     End Property
 
+    Public Sub fromByteArray(ByVal ba As Byte())
+        For n As Integer = 0 To vals.Length - 1
+            vals(n) = New samplevalue(ba(n * 2), ba(n * 2 + 1))
+        Next n
+    End Sub
+
     Public Function toByteArray() As Byte()
         Dim ba As Byte() = New Byte() {}
         Dim bn As Integer

@@ -82,9 +82,9 @@ Public Class serialPortFinder
 
         Catch ex1 As UnauthorizedAccessException
             portInfo.isAvailable = False
-        Catch ex As IO.FileNotFoundException
-            ' A port that has vanished is dropped: resetting the structure clears port, so it is
-            ' not reported.
+        Catch ex As IO.IOException
+            ' A port that has vanished or fails to open is dropped: resetting the structure clears
+            ' port, so it is not reported.
             portInfo = Nothing
         End Try
 

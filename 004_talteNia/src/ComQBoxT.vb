@@ -54,7 +54,7 @@ Public NotInheritable Class ComQBoxT
         Get
             Dim connected As Boolean = False
             If Not qbox Is Nothing Then
-                If qbox.functionType = QBoxFunctionType.QBoxTestTool Then connected = True
+                If qbox.functionType = QBoxFunctionType.testbox Then connected = True
             End If
             Return connected
         End Get
@@ -154,7 +154,7 @@ Public NotInheritable Class ComQBoxT
     ''' </summary>
     Public Overrides Function initconnection() As enInitResponse
         If MyBase.initconnection() = enInitResponse.qboxFound Then
-            If qbox.functionType <> QBoxFunctionType.QBoxTestTool Then
+            If qbox.functionType <> QBoxFunctionType.testbox Then
                 closeconnection(True)
                 Return enInitResponse.qboxWrongType
             End If
@@ -191,12 +191,12 @@ Public NotInheritable Class ComQBoxT
                 If qbox.issueStopReplayCommand Then
                     processqueuedcommands()
                     Dim maxloop As Long = 0
-                    While qbox.CurrentTestboxState <> enTestboxState.TestTool_DeviceModeState_Standby And maxloop < 250
+                    While qbox.CurrentTestboxState <> enTestboxState.idle And maxloop < 250
                         Threading.Thread.Sleep(10)
                         maxloop += 1
                     End While
                     qbox.InittickerReset = True
-                    If qbox.UnprocessedIssuedCmds = 0 And qbox.CurrentTestboxState = enTestboxState.TestTool_DeviceModeState_Standby Then
+                    If qbox.UnprocessedIssuedCmds = 0 And qbox.CurrentTestboxState = enTestboxState.idle Then
                         CmdStopReplay = True
                         If _outputbeep Then Console.Beep(220, 400)
                     End If
@@ -236,12 +236,12 @@ Public NotInheritable Class ComQBoxT
                 CmdStartReplay1 = False
                 processqueuedcommands()
                 Dim maxloop As Long = 0
-                While qbox.CurrentTestboxState <> enTestboxState.TestTool_DeviceModeState_ReplayActive And maxloop < 250
+                While qbox.CurrentTestboxState <> enTestboxState.replaying And maxloop < 250
                     Threading.Thread.Sleep(10)
                     maxloop += 1
                 End While
                 qbox.InittickerReset = True
-                If qbox.UnprocessedIssuedCmds = 0 And qbox.CurrentTestboxState = enTestboxState.TestTool_DeviceModeState_ReplayActive Then
+                If qbox.UnprocessedIssuedCmds = 0 And qbox.CurrentTestboxState = enTestboxState.replaying Then
                     CmdStartReplay1 = True
                     If _outputbeep Then Console.Beep(392, 200)
                 End If
@@ -282,12 +282,12 @@ Public NotInheritable Class ComQBoxT
                 CmdStartReplay2 = False
                 processqueuedcommands()
                 Dim maxloop As Long = 0
-                While qbox.CurrentTestboxState <> enTestboxState.TestTool_DeviceModeState_ReplayActive And maxloop < 250
+                While qbox.CurrentTestboxState <> enTestboxState.replaying And maxloop < 250
                     Threading.Thread.Sleep(10)
                     maxloop += 1
                 End While
                 qbox.InittickerReset = True
-                If qbox.UnprocessedIssuedCmds = 0 And qbox.CurrentTestboxState = enTestboxState.TestTool_DeviceModeState_ReplayActive Then
+                If qbox.UnprocessedIssuedCmds = 0 And qbox.CurrentTestboxState = enTestboxState.replaying Then
                     CmdStartReplay2 = True
                     If _outputbeep Then Console.Beep(392, 200)
                 End If
@@ -311,13 +311,13 @@ Public NotInheritable Class ComQBoxT
                 qbox.InittickerDisabled = True
                 If MyBase.CmdDeleteAll() Then
                     Dim maxloop As Long = 0
-                    While qbox.CurrentTestboxState = enTestboxState.TestTool_DeviceModeState_Busy And maxloop < 1600
+                    While qbox.CurrentTestboxState = enTestboxState.busy And maxloop < 1600
                         Threading.Thread.Sleep(10)
                         maxloop += 1
                     End While
                     qbox.InittickerReset = True
                     qbox.InittickerDisabled = False
-                    If qbox.CurrentTestboxState <> enTestboxState.TestTool_DeviceModeState_Busy Then CmdDeleteAll = True
+                    If qbox.CurrentTestboxState <> enTestboxState.busy Then CmdDeleteAll = True
                 End If
             End If
         Catch ex As Exception

@@ -91,7 +91,7 @@ Partial Public MustInherit Class QBoxCtrl
             Case GetType(ObjectDisposedException).ToString
             Case Else
                 If Not qbox Is Nothing Then
-                    If qbox.functionType = QBoxFunctionType.QBoxTestTool Then
+                    If qbox.functionType = QBoxFunctionType.testbox Then
                         qbox.issueDeleteAllCommand(True)
                     End If
                 End If
