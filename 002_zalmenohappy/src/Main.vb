@@ -42,6 +42,14 @@ Public Class Main
 		End Set
 	End Property
 
+	<STAThread()> _
+	Public Shared Sub Main()
+		Application.EnableVisualStyles()
+		AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf app_Exception
+		setCulture()
+		initDongleSoftwareProtection(False, False)
+		start()
+	End Sub
 	Private Shared Sub setCulture()
 		Dim _lang As Integer
 		Try
@@ -76,7 +84,7 @@ Public Class Main
 				' box raises WriteFinished.
 				qBox.issueDeleteAllCommand(False)
 				frm = New formWait
-				If qBox.functionType = QBox30.QBoxFunctionType.test Then
+				If qBox.functionType = QBox30.QBoxFunctionType.testbox Then
 					CType(frm, formWait).mode = formWait.waitMode.format
 				Else
 					CType(frm, formWait).mode = formWait.waitMode.deleteall
@@ -103,9 +111,9 @@ Public Class Main
 		If writeout Then
 			' Writing starts before the wait form is shown. Its Yes result depends on
 			' WriteFinished.
-			qBox.writeChanges()
 			frm = New formWait
 			CType(frm, formWait).mode = formWait.waitMode.write
+			qBox.writeChanges()
 			Dim result As DialogResult = frm.ShowDialog
 			If result = Windows.Forms.DialogResult.Yes Then
 				If Not qBox Is Nothing Then

@@ -259,11 +259,11 @@ Public Class MessageManager
     ''' <param name="code">Message code</param>
     ''' <param name="sourceID">Message module code</param>
     Public Function ShowMessage(ByVal code As MessageCode, _
-                                ByVal title As String, _
-                                ByVal data1 As String, _
-                                ByVal data2 As String, _
-                                ByVal sourceID As Integer, _
-                                ByVal comment As String) As DialogResult
+                                Optional ByVal title As String = "", _
+                                Optional ByVal data1 As String = "", _
+                                Optional ByVal data2 As String = "", _
+                                Optional ByVal sourceID As Integer = 0, _
+                                Optional ByVal comment As String = "") As DialogResult
         Dim data As New MessageBoxData
         data = GetMessage(code)
         ' Unknown code: shows the unhandled text, with data1 and data2 on the next line separated

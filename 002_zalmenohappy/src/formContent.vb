@@ -1,9 +1,15 @@
 Public Class formContent
     Inherits formWizard
+    ' An unqualified qBox names the namespace zalmeno.QBox: this reaches Main's box.
+    Private Shared ReadOnly Property qBox() As zalmeno.QBox.QBox30
+        Get
+            Return Main.qBox
+        End Get
+    End Property
 
     Protected programControls As Control.ControlCollection
     Protected boxConnector As zalmeno.QBox.qboxconnector
-    Protected pieColors As Color()
+    Protected pieColors As Drawing.Color()
     Protected ebpath As String
     Protected tbpath As String
     Private _lockProgramContent As Boolean
@@ -15,12 +21,12 @@ Public Class formContent
 
         ' Alpha 70 makes the slices translucent. UpdateData keeps the last entry for the
         ' free-memory slice and cycles the slots through the others.
-        pieColors = {Color.FromArgb(70, zalmeno.Color.Orange), _
-                     Color.FromArgb(70, zalmeno.Color.Yellow), _
-                     Color.FromArgb(70, zalmeno.Color.Green), _
-                     Color.FromArgb(70, zalmeno.Color.Blue), _
-                     Color.FromArgb(70, zalmeno.Color.Violet), _
-                     Color.FromArgb(70, Color.Blue)}
+        pieColors = {Drawing.Color.FromArgb(70, zalmeno.Color.Orange), _
+                     Drawing.Color.FromArgb(70, zalmeno.Color.Yellow), _
+                     Drawing.Color.FromArgb(70, zalmeno.Color.Green), _
+                     Drawing.Color.FromArgb(70, zalmeno.Color.Blue), _
+                     Drawing.Color.FromArgb(70, zalmeno.Color.Violet), _
+                     Drawing.Color.FromArgb(70, Drawing.Color.Blue)}
 
         ' Alias for panelMain.Controls. Name lookups such as "panelProgram0", "panelSelectTest"
         ' and "panelTestResults" go through it.
@@ -243,6 +249,32 @@ Public Class formContent
                 Me.BeginInvoke(New EventHandler(AddressOf InitHandler))
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The box's errors, on the UI thread and as 004's QBoxCtrl.qbox_Exception handles them: a timeout
+    ''' or an invalid operation closes the box; thread abort, I/O and disposed-port errors are ignored;
+    ''' any other error stops a test box with delete all. Every error is logged.
+    ''' </summary>
+    Private Sub qbox_Exception(ByVal sender As Object, ByVal e As zalmeno.QBox.cQBox.ExceptionEventArgs)
+        If Me.IsHandleCreated Then
+            Me.BeginInvoke(New EventHandler(Of zalmeno.QBox.cQBox.ExceptionEventArgs)(AddressOf qboxExceptionHandler), sender, e)
+        End If
+    End Sub
+
+    Private Sub qboxExceptionHandler(ByVal sender As Object, ByVal e As zalmeno.QBox.cQBox.ExceptionEventArgs)
+        zalmeno.util.log.writeLine(e.Exception.ToString)
+        Select Case e.Exception.GetType.ToString
+            Case GetType(TimeoutException).ToString, GetType(InvalidOperationException).ToString
+                CType(sender, zalmeno.QBox.QBox30).close()
+            Case GetType(Threading.ThreadAbortException).ToString
+            Case GetType(IO.IOException).ToString
+            Case GetType(ObjectDisposedException).ToString
+            Case Else
+                If CType(sender, zalmeno.QBox.QBox30).functionType = zalmeno.QBox.QBox30.QBoxFunctionType.testbox Then
+                    CType(sender, zalmeno.QBox.QBox30).issueDeleteAllCommand(True)
+                End If
+        End Select
     End Sub
 
     ''' <summary>
@@ -713,7 +745,7 @@ Public Class formContent
     Protected Sub InitializePieChart()
         ' Placeholder of one full slice until UpdateData supplies real values.
         Me.pieMemory.Values = New Decimal() {100}
-        Me.pieMemory.Colors = {Color.FromArgb(70, Color.Blue)}
+        Me.pieMemory.Colors = {Drawing.Color.FromArgb(70, Drawing.Color.Blue)}
         Me.pieMemory.EdgeLineWidth = 0
         Me.pieMemory.EdgeColorType = System.Drawing.PieChart.EdgeColorType.CustomBlackLineWidth1
         Me.pieMemory.SliceRelativeDisplacements = New Single() {0.05}
@@ -721,7 +753,7 @@ Public Class formContent
         Me.pieMemory.ToolTips = {""}
         ' The chart text uses the parent's font family at 8 pt.
         Me.pieMemory.Font = New Font(Me.pieMemory.Parent.Font.FontFamily, 8)
-        Me.pieMemory.ForeColor = Color.Black
+        Me.pieMemory.ForeColor = Drawing.Color.Black
 
         Me.pieMemory.InitialAngle = 45
         Me.pieMemory.SliceRelativeHeight = 0.25
@@ -902,7 +934,7 @@ Public Class formContent
         Dim programinfos(qBox.data.programCount) As String
         Dim values(qBox.data.programCount) As Decimal
         Dim displacement(qBox.data.programCount) As Single
-        Dim colors(qBox.data.programCount) As Color
+        Dim colors(Main.qBox.data.programCount) As Drawing.Color
         Dim oPanel As panelProgram
         Dim p As zalmeno.QBox.QBox30.qbox3program
         Dim entry As DictionaryEntry
@@ -2008,9 +2040,9 @@ Public Class formContent
             panelSelectedTestSample.Padding = New System.Windows.Forms.Padding(2, 2, 2, 2)
             panelSelectedTestSample.Dock = System.Windows.Forms.DockStyle.Fill
             panelSelectedTestSample.Name = "panelSampleSelectHeader"
-            panelSelectedTestSample.BackColor = Color.White
+            panelSelectedTestSample.BackColor = Drawing.Color.White
             panelSelectedTestSample.BorderStyle = BorderStyle.FixedSingle
-            panelSelectedTestSample.BorderColor = Color.SlateGray
+            panelSelectedTestSample.BorderColor = Drawing.Color.SlateGray
 
             panelSelectedTestSample.Curvature = 1
             panelSelectedTestSample.TabIndex = 2
@@ -2168,6 +2200,20 @@ Public Class formContent
             Catch ex As Exception
                 MsgBox(ex.ToString)
             End Try
+        End Sub
+
+        ''' <summary>
+        ''' Records the item under the mouse and the drag rectangle around the point, which MouseMove
+        ''' and the context menu read. Joined in New.
+        ''' </summary>
+        Private Sub listSelectSample_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+            indexOfItemUnderMouseToDrag = listSelectSample.IndexFromPoint(e.X, e.Y)
+            If indexOfItemUnderMouseToDrag <> ListBox.NoMatches Then
+                Dim dragSize As Size = SystemInformation.DragSize
+                dragBoxFromMouseDown = New Rectangle(New Point(e.X - (dragSize.Width \ 2), e.Y - (dragSize.Height \ 2)), dragSize)
+            Else
+                dragBoxFromMouseDown = Rectangle.Empty
+            End If
         End Sub
 
         Private Sub listSelectSample_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles listSelectSample.MouseMove
@@ -2485,8 +2531,8 @@ Public Class formContent
             Dim g As Graphics
             g = e.Graphics
             g.SmoothingMode = Drawing2D.SmoothingMode.HighSpeed
-            Dim pen As Pen = New Pen(Color.FromArgb(100, zalmeno.Color.ZalmenoBlue))
-            Dim pen1 As Pen = New Pen(Color.FromArgb(120, Color.White))
+            Dim pen As Pen = New Pen(Drawing.Color.FromArgb(100, zalmeno.Color.ZalmenoBlue))
+            Dim pen1 As Pen = New Pen(Drawing.Color.FromArgb(120, Drawing.Color.White))
             Dim x0, y0 As Single
             x0 = 4
             y0 = 0

@@ -6,8 +6,6 @@ Imports zalmeno.QBox.QBox30
 Partial Public Class formContentHappy
 	Inherits System.Windows.Forms.Form
 
-	Friend lnkAccount As New LinkLabel
-	Friend lnkSettings As New LinkLabel
 
 	Private logger As Logger = LogManager.GetCurrentClassLogger()
 
@@ -56,7 +54,7 @@ Partial Public Class formContentHappy
 					Case QBoxFunctionType.Enduser
 						.BoxType = BoxPrograms.SupportedBoxTypes.ENDUSER
 						_boxIconKey = "BoxHappy.ico"
-					Case QBoxFunctionType.Clinic
+					Case QBoxFunctionType.medical
 						.BoxType = BoxPrograms.SupportedBoxTypes.MEDICAL
 						_boxIconKey = "Box3.ico"
 					Case Else

@@ -1,4 +1,4 @@
-Imports nlog = NLog
+Imports NLog
 Imports zalmeno.happy.ServiceClient
 Imports PieChart
 
@@ -244,7 +244,7 @@ Partial Public Class formContentHappy
             If Not cCategories.Selected Is Nothing Then
                 ' The loaded list is reused only when the default category is selected. Any other
                 ' selection may hold just part of the therapies.
-                If cCategories.Selected.Type = CategoryItem.CategoryType.DefaultCategory And Not Me.cTherapies Is Nothing Then
+                If cCategories.Selected.Type = CategoryItem.CategoryTypes.complete And Not Me.cTherapies Is Nothing Then
                     cTherapies = Me.cTherapies
                 End If
             End If
@@ -263,7 +263,7 @@ Partial Public Class formContentHappy
             ' Returns at the first obligatory licence. A missing or empty list means no login is
             ' required.
             For _index As Integer = 1 To cTherapies.Count
-                If cTherapies.item(_index).License = TherapyItem.LicenseType.obligatory Then
+                If cTherapies(_index).License = TherapyItem.LicenseType.obligatory Then
                     Return True
                 End If
             Next
@@ -286,18 +286,18 @@ Partial Public Class formContentHappy
             PanelExStatus.Visible = True
             pgBarState.Visible = False
             PanelExStatus.BorderStyle = BorderStyle.FixedSingle
-            PanelExStatus.BackColor = Color.White
+            PanelExStatus.BackColor = Drawing.Color.White
             PanelExStatus.Curvature = 20
 
             lblCaption.Text = My.Resources.string100_ConnectingService
             lblCaption.Font = New Font("Tahoma", 11.25!, FontStyle.Bold, GraphicsUnit.Point)
-            lblCaption.ForeColor = Color.FromArgb(201, 53, 109)
+            lblCaption.ForeColor = Drawing.Color.FromArgb(201, 53, 109)
         Else
             PanelExStatus.BorderStyle = BorderStyle.None
-            PanelExStatus.BackColor = Color.Transparent
+            PanelExStatus.BackColor = Drawing.Color.Transparent
             lblCaption.Text = My.Resources.ApplicationTitle
             lblCaption.Font = New Font("Tahoma", 14.25!, FontStyle.Bold, GraphicsUnit.Point)
-            lblCaption.ForeColor = Color.Black
+            lblCaption.ForeColor = Drawing.Color.Black
             PanelExStatus.Visible = True
             pgBarState.Visible = False
         End If
@@ -471,15 +471,15 @@ Partial Public Class formContentHappy
 
         If Not lv_Therapies Is Nothing Then
             For _index = 1 To lv_Therapies.Count
-                pgm = lv_Therapies.Item(_index)
+                pgm = lv_Therapies(_index)
                 ' Rows keep the TherapyList order. Elsewhere in this form, ListViewItem.Index + 1
                 ' is taken as the therapy's 1-based position in cTherapies.
                 lstItem = New ListViewItem(pgm.Name, 0)
                 ' Rows alternate by 1-based index: odd rows are tinted, even rows white.
                 If _index Mod 2 = 0 Then
-                    lstItem.BackColor = Color.White
+                    lstItem.BackColor = Drawing.Color.White
                 Else
-                    lstItem.BackColor = Color.FromArgb(235, 255, 255)
+                    lstItem.BackColor = Drawing.Color.FromArgb(235, 255, 255)
                 End If
                 ' Image 0 marks free therapies, and image 1 any other licence type.
                 If pgm.License = TherapyItem.LicenseType.free Then
@@ -538,22 +538,22 @@ Partial Public Class formContentHappy
                 parentNode.ImageKey = "Categorylist"
                 parentNode.SelectedImageKey = "Categorylist_sel"
                 parentNode.Tag = cat
-                parentNode.BackColor = Color.WhiteSmoke
+                parentNode.BackColor = Drawing.Color.WhiteSmoke
             End If
 
             If Not parentNode Is Nothing Then
                 '** add the Categories
                 For _index = 1 To lv_Categories.Count
-                    cat = CType(lv_Categories.Item(_index), CategoryItem)
+                    cat = CType(lv_Categories(_index), CategoryItem)
                     ' The default category is the root and is skipped among the children. Names
                     ' starting with "#" are hidden.
-                    If cat.Type <> CategoryItem.CategoryType.DefaultCategory And Not cat.Name.StartsWith("#") Then
+                    If cat.Type <> CategoryItem.CategoryTypes.complete And Not cat.Name.StartsWith("#") Then
                         '**  create a tree node
                         node = New TreeNode(cat.Name)
                         node.ImageKey = "Therapylist"
                         node.SelectedImageKey = "Therapylist_sel"
                         node.Tag = cat
-                        node.BackColor = Color.White
+                        node.BackColor = Drawing.Color.White
 
                         '**  Add the node underneath the default node
                         parentNode.Nodes.Add(node)
@@ -743,9 +743,9 @@ Partial Public Class formContentHappy
         panelQbox.Dock = DockStyle.Left
 
 
-        ' The image has its own ProgramCount. item(n) mirrors ProgramEnabled of slot n.
+        ' The image has its own ProgramCount. Its ProgramEnabled(n) mirrors ProgramEnabled of slot n.
         For index = 1 To panelQbox.ProgramCount
-            panelQbox.item(index) = (Me.cBoxPrograms.ProgramList(index.ToString).ProgramEnabled)
+            panelQbox.ProgramEnabled(index) = (Me.cBoxPrograms.ProgramList(index.ToString).ProgramEnabled)
         Next index
         panelQbox.Name = "panelQBox"
 

@@ -10,6 +10,12 @@ Imports System.Security.Cryptography
 
 Partial Public Class formContentHappy
     Inherits System.Windows.Forms.Form
+    ' An unqualified qBox names the namespace zalmeno.QBox: this reaches Main's box.
+    Private Shared ReadOnly Property qBox() As zalmeno.QBox.QBox30
+        Get
+            Return Main.qBox
+        End Get
+    End Property
 
     Private Function TryUserLogin(ByVal UserName As String, ByVal UserAuth As String, ByVal ShowMsg As Boolean) As UserLogin
 
@@ -84,7 +90,7 @@ Partial Public Class formContentHappy
             lblSubscriptionState.Text = My.Resources.LicenseLimit + " " + cUserLogin.SubscriptionValidTo.ToShortDateString()
             ' Zero or fewer days left counts as expired and is shown in red.
             If cUserLogin.SubscriptionDaysLeft <= 0 Then
-                lblSubscriptionState.ForeColor = Color.Red
+                lblSubscriptionState.ForeColor = Drawing.Color.Red
                 ToolTipInfos.SetToolTip(lblSubscriptionState, My.Resources.LicenseDaysOpen + " " + cUserLogin.SubscriptionDaysLeft.ToString())
             Else
                 ToolTipInfos.SetToolTip(lblSubscriptionState, My.Resources.LicenseDaysOpen + " " + cUserLogin.SubscriptionDaysLeft.ToString())
@@ -211,6 +217,18 @@ Partial Public Class formContentHappy
                 End Try
 
             End If
+        End If
+
+    End Sub
+
+    Private Sub lvwTherapies_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvwTherapies.MouseDown
+
+        _ItemUnderMouseToDrag = lvwTherapies.GetItemAt(e.X, e.Y)
+        If Not _ItemUnderMouseToDrag Is Nothing Then
+            Dim dragSize As Size = SystemInformation.DragSize
+            _dragBoxFromMouseDown = New Rectangle(New Point(e.X - (dragSize.Width \ 2), e.Y - (dragSize.Height \ 2)), dragSize)
+        Else
+            _dragBoxFromMouseDown = Rectangle.Empty
         End If
 
     End Sub
@@ -345,7 +363,7 @@ Partial Public Class formContentHappy
         End If
 
         If cBoxPrograms.Changed Then
-            If cBoxPrograms(True) Then
+            If cBoxPrograms.Changed(True) Then
                 If qhappyClient.InitServiceConnection(True) <> zalmeno.happy.ServiceClient.ClientConnectionState.ServiceConnected Then
                     msgHandler.ShowMessage(MessageManager.MessageCode.msgError2007, , , , 100)
                     RequestError = True
@@ -572,15 +590,15 @@ Partial Public Class formContentHappy
             End If
             fwversion = "Type: "
             Select Case qBox.functionType
-                Case QBoxFunctionType.EnduserBox
+                Case QBoxFunctionType.enduser
                     fwversion += "Enduser Box (Happy Box)"
-                Case QBoxFunctionType.MedicalBox
+                Case QBoxFunctionType.medical
                     fwversion += "Medical Box (ZalmenoBox 3)"
-                Case QBoxFunctionType.allergenBox
+                Case QBoxFunctionType.pollen
                     fwversion += "Pollenbox)"
-                Case QBoxFunctionType.TaktBox
+                Case QBoxFunctionType.testbox
                     fwversion += "ZalmenoBox T"
-                Case QBoxFunctionType.SimpleBox
+                Case CType(254, QBoxFunctionType)
                     fwversion += "ZalmenoBox S"
                 Case Else
                     fwversion += "<unbekannt> (" & qBox.functionType.ToString & ")"

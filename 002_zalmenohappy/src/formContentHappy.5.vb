@@ -494,27 +494,27 @@ Partial Public Class formContentHappy
                     Enabled = True
                     Me.Cursor = Cursors.Default
                     Me.BorderStyle = BorderStyle.FixedSingle
-                    Me.BorderColor = Color.FromArgb(0, 180, 239)
+                    Me.BorderColor = Drawing.Color.FromArgb(0, 180, 239)
                     Me.BorderWidth = 2
                     Me.Curvature = 15
-                    Me.BackColor = Color.White
-                    Me.BackColor2 = Color.FromArgb(201, 53, 109)
+                    Me.BackColor = Drawing.Color.White
+                    Me.BackColor2 = Drawing.Color.FromArgb(201, 53, 109)
                     Me.GradientMode = LinearGradientMode.ForwardDiagonal
                     Me.GradientOffset = 20
                     Me.panelExTherapyName.BorderStyle = BorderStyle.FixedSingle
-                    Me.panelExTherapyName.BackColor = Color.White
-                    Me.panelExTherapyName.BackColor2 = Color.White
+                    Me.panelExTherapyName.BackColor = Drawing.Color.White
+                    Me.panelExTherapyName.BackColor2 = Drawing.Color.White
                     Me.panelExTherapyName.GradientMode = LinearGradientMode.Horizontal
                     Me.panelExTherapyName.Curvature = 8
                     Me.panelExTherapyName.Cursor = Cursors.Hand
                     ' The Updated styles differ only in drawing the therapy name and its border
                     ' black instead of gray.
                     If _style = PanelStyle.UpdatedActivated Then
-                        Me.lblTherapyName.ForeColor = Color.Black
-                        Me.panelExTherapyName.BorderColor = Color.Black
+                        Me.lblTherapyName.ForeColor = Drawing.Color.Black
+                        Me.panelExTherapyName.BorderColor = Drawing.Color.Black
                     Else
-                        Me.lblTherapyName.ForeColor = Color.Gray
-                        Me.panelExTherapyName.BorderColor = Color.Gray
+                        Me.lblTherapyName.ForeColor = Drawing.Color.Gray
+                        Me.panelExTherapyName.BorderColor = Drawing.Color.Gray
                     End If
                     Me.linkDelete.Visible = True
                     Me.linkReset.Visible = True
@@ -523,24 +523,24 @@ Partial Public Class formContentHappy
                     Enabled = True
                     Me.Cursor = Cursors.Default
                     Me.BorderStyle = BorderStyle.FixedSingle
-                    Me.BorderColor = Color.Gray
+                    Me.BorderColor = Drawing.Color.Gray
                     Me.BorderWidth = 2
                     Me.Curvature = 15
-                    Me.BackColor = Color.White
-                    Me.BackColor2 = Color.White
+                    Me.BackColor = Drawing.Color.White
+                    Me.BackColor2 = Drawing.Color.White
                     Me.GradientMode = LinearGradientMode.Horizontal
                     Me.GradientOffset = 0
                     Me.panelExTherapyName.BorderStyle = BorderStyle.FixedSingle
-                    Me.panelExTherapyName.BackColor = Color.White
-                    Me.panelExTherapyName.BackColor2 = Color.White
+                    Me.panelExTherapyName.BackColor = Drawing.Color.White
+                    Me.panelExTherapyName.BackColor2 = Drawing.Color.White
                     Me.panelExTherapyName.Curvature = 8
                     Me.panelExTherapyName.Cursor = Cursors.Hand
                     If _style = PanelStyle.UpdatedDeactivated Then
-                        Me.lblTherapyName.ForeColor = Color.Black
-                        Me.panelExTherapyName.BorderColor = Color.Black
+                        Me.lblTherapyName.ForeColor = Drawing.Color.Black
+                        Me.panelExTherapyName.BorderColor = Drawing.Color.Black
                     Else
-                        Me.lblTherapyName.ForeColor = Color.Gray
-                        Me.panelExTherapyName.BorderColor = Color.Gray
+                        Me.lblTherapyName.ForeColor = Drawing.Color.Gray
+                        Me.panelExTherapyName.BorderColor = Drawing.Color.Gray
                     End If
                     Me.linkDelete.Visible = True
                     Me.linkReset.Visible = True
@@ -550,19 +550,19 @@ Partial Public Class formContentHappy
                     Me.Cursor = Cursors.No
                     Enabled = False
                     Me.BorderStyle = BorderStyle.FixedSingle
-                    Me.BorderColor = Color.Gray
+                    Me.BorderColor = Drawing.Color.Gray
                     Me.BorderWidth = 1
                     Me.Curvature = 15
-                    Me.BackColor = Color.White
-                    Me.BackColor2 = Color.LightGray
+                    Me.BackColor = Drawing.Color.White
+                    Me.BackColor2 = Drawing.Color.LightGray
                     Me.GradientMode = LinearGradientMode.ForwardDiagonal
                     Me.GradientOffset = 20
                     Me.panelExTherapyName.BorderStyle = BorderStyle.FixedSingle
-                    Me.panelExTherapyName.BorderColor = Color.Gray
-                    Me.panelExTherapyName.BackColor = Color.WhiteSmoke
-                    Me.panelExTherapyName.BackColor2 = Color.WhiteSmoke
+                    Me.panelExTherapyName.BorderColor = Drawing.Color.Gray
+                    Me.panelExTherapyName.BackColor = Drawing.Color.WhiteSmoke
+                    Me.panelExTherapyName.BackColor2 = Drawing.Color.WhiteSmoke
                     Me.panelExTherapyName.Curvature = 8
-                    Me.lblTherapyName.ForeColor = Color.Gray
+                    Me.lblTherapyName.ForeColor = Drawing.Color.Gray
                     Me.linkDelete.Visible = False
                     Me.linkReset.Visible = False
             End Select
@@ -581,7 +581,7 @@ Partial Public Class formContentHappy
         ''' only fills them.
         ''' </summary>
         Private Sub CreateBoxUI(ByVal QBoxType As BoxPrograms.SupportedBoxTypes)
-            Dim TextColor As Color
+            Dim TextColor As Drawing.Color
             With Me
 
                 imageQBox = New PictureBox
@@ -591,10 +591,10 @@ Partial Public Class formContentHappy
                 If QBoxType = BoxPrograms.SupportedBoxTypes.enduser Then
                     imageQBox.Image = My.Resources.qboxhappy_lock
 
-                    TextColor = Color.FromArgb(0, 180, 239)
+                    TextColor = Drawing.Color.FromArgb(0, 180, 239)
                 Else
                     imageQBox.Image = My.Resources.qbox3
-                    TextColor = Color.Navy
+                    TextColor = Drawing.Color.Navy
                 End If
                 imageQBox.SizeMode = PictureBoxSizeMode.AutoSize
                 imageQBox.Dock = DockStyle.Left
@@ -612,11 +612,11 @@ Partial Public Class formContentHappy
                         .AutoSize = True
                         .Text = (i + 1).ToString
                         .Font = New Font("Tahoma", 14.25!, FontStyle.Bold, GraphicsUnit.Point)
-                        .BackColor = Color.White
+                        .BackColor = Drawing.Color.White
                         .ForeColor = TextColor
                         .LinkColor = TextColor
-                        .DisabledLinkColor = Color.Gray
-                        .ActiveLinkColor = Color.FromArgb(0, 180, 239)
+                        .DisabledLinkColor = Drawing.Color.Gray
+                        .ActiveLinkColor = Drawing.Color.FromArgb(0, 180, 239)
                         .LinkBehavior = LinkBehavior.HoverUnderline
                         ' Rows are 32 pixels apart, and the radio sits 7 pixels lower and 25 to
                         ' the right of its link. For row 3 (i = 2) the link is at y 90 and the
@@ -629,7 +629,7 @@ Partial Public Class formContentHappy
                     With optProgram(i)
                         .AutoSize = True
                         .Text = ""
-                        .BackColor = Color.White
+                        .BackColor = Drawing.Color.White
                         .Location = New Point(84, (i * 32) + 33)
                         .Checked = False
                         .Name = (i + 1).ToString()

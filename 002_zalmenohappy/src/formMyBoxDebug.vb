@@ -5,6 +5,12 @@ Imports zalmeno.file5ee
 Imports System.Web.Services.Protocols
 
 Public Class formMyBoxDebug
+    ' An unqualified qBox names the namespace zalmeno.QBox: this reaches Main's box.
+    Private Shared ReadOnly Property qBox() As zalmeno.QBox.QBox30
+        Get
+            Return Main.qBox
+        End Get
+    End Property
     Private FileDir As String = ""
     Dim serviceclient As zalmeno.happy.ServiceClient
 
@@ -284,7 +290,7 @@ Public Class formMyBoxDebug
                 fwversion += "Medical Box (ZalmenoBox 3)"
             Case zalmeno.QBox.QBox30.QBoxFunctionType.pollen
                 fwversion += "Pollenbox)"
-            Case zalmeno.QBox.QBox30.QBoxFunctionType.quinttest
+            Case zalmeno.QBox.QBox30.QBoxFunctionType.testbox
                 fwversion += "ZalmenoBox T"
             Case Else
                 fwversion += "<unbekannt> (" + qBox.functionType.ToString() + ")"
@@ -355,7 +361,7 @@ Public Class formMyBoxDebug
                 debugText = debugText & vbCrLf & "Liste verfügbarer ZalmenoHappy Programme " & vbCrLf
 
                 For countCat = 1 To catList.Count
-                    cat = catList.Item(countCat)
+                    cat = catList(countCat)
                     If cat.Type = 0 Or cat.Type = 3 Then
                         therapyList = New zalmeno.happy.TherapyList(serviceclient.RequestTherapies("", cat.Number, cat.SortBy))
 

@@ -37,7 +37,9 @@ Public Class formWait
 		' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
 		Me.Text = My.Resources.ApplicationTitle
 		' Handlers go on the shared box at construction, so Main.qBox must already be assigned
-		' when a formWait is created.
+		' when a formWait is created. Its window is made here, so a WriteFinished that comes before
+		' ShowDialog is posted to it instead of dropped.
+		CreateHandle()
 		AddHandler Main.qBox.ProgressChanged, AddressOf qbox_ProgressChanged
 		AddHandler Main.qBox.WriteFinished, AddressOf qbox_WriteFinished
 		If (Main.EnabledProgramType = Main.ProgramFunctionType.enduser) Then

@@ -312,7 +312,6 @@ Public Class QBox30
                 _serial = latin1.GetString(r, 4, 16).TrimEnd(Chr(0))
                 _fw = latin1.GetString(r, 20, 16).TrimEnd(Chr(0))
                 _data = New qbox3data(_programCount)
-                _connState = QDeviceState.connected
                 setSync(syncState.readingHeader)
                 issue(QBoxCommands.status, Nothing)
                 issue(QBoxCommands.readName, Nothing)
@@ -322,6 +321,8 @@ Public Class QBox30
             Case QBoxCommands.readName
                 _name = latin1.GetString(r)
                 nameChanged = False
+                ' Connected once identity and name are known: callers show the name right away.
+                _connState = QDeviceState.connected
             Case QBoxCommands.readProgram
                 Dim p As New qbox3program
                 p.comment1 = latin1.GetString(r, 0, COMMENTLENGTH)
