@@ -10,7 +10,7 @@ Public Class PortalFixture
 
     Public Sub New()
         ClientSettings.ApplyTestConfig()
-        ' tests/Happy.Tests/bin/<configuration>/<framework> -> stubs/PortalStub/bin/<configuration>/<framework>
+        ' tests/<project>/bin/<configuration>/<framework> -> stubs/PortalStub/bin/<configuration>/<framework>
         Dim dir As New DirectoryInfo(Path.GetDirectoryName(GetType(PortalFixture).Assembly.Location))
         Dim exe As String = Path.Combine(dir.Parent.Parent.Parent.Parent.Parent.FullName, "stubs", "PortalStub", "bin", dir.Parent.Name, dir.Name, "PortalStub.exe")
         stub = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & New Uri(Url).Port) With {.UseShellExecute = False, .RedirectStandardOutput = True})

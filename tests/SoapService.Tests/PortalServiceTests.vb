@@ -4,35 +4,6 @@ Imports Xunit
 Imports zalmeno.web.happySoapService
 
 ''' <summary>
-''' Starts the portal stand-in (stubs/PortalStub) on the port of the Url the client takes from its
-''' settings (App.config), and ends it after the tests.
-''' </summary>
-Public Class PortalFixture
-    Implements IDisposable
-    Private ReadOnly stub As Process
-
-    Public Sub New()
-        ClientSettings.ApplyTestConfig()
-        ' tests/SoapService.Tests/bin/<configuration>/<framework> -> stubs/PortalStub/bin/<configuration>/<framework>
-        Dim dir As New DirectoryInfo(Path.GetDirectoryName(GetType(PortalFixture).Assembly.Location))
-        Dim exe As String = Path.Combine(dir.Parent.Parent.Parent.Parent.Parent.FullName, "stubs", "PortalStub", "bin", dir.Parent.Name, dir.Name, "PortalStub.exe")
-        Dim port As Integer = New Uri(New HappyPortalService().Url).Port
-        stub = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim ready = stub.StandardOutput.ReadLineAsync()
-        If Not ready.Wait(30000) OrElse ready.Result Is Nothing Then
-            Dispose()
-            Throw New InvalidOperationException("portal stand-in did not start: " & exe)
-        End If
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If Not stub.HasExited Then stub.Kill()
-        stub.WaitForExit(10000)
-        stub.Dispose()
-    End Sub
-End Class
-
-''' <summary>
 ''' Each portal operation through HappyPortalService, constructed as a caller does (Url from settings).
 ''' </summary>
 Public Class PortalServiceTests
