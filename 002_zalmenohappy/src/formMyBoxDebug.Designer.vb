@@ -60,7 +60,7 @@ Partial Class formMyBoxDebug
         '
         Me.cmdValidate.Location = New System.Drawing.Point(154, 19)
         Me.cmdValidate.Name = "cmdValidate"
-        Me.cmdValidate.Size = New System.Drawing.Size(90, 19)
+        Me.cmdValidate.Size = New System.Drawing.Size(90, 23)
         Me.cmdValidate.TabIndex = 1
         Me.cmdValidate.Text = "Validate"
         Me.cmdValidate.UseVisualStyleBackColor = True
@@ -106,7 +106,7 @@ Partial Class formMyBoxDebug
         '
         Me.btnRequestProgramData.Location = New System.Drawing.Point(9, 19)
         Me.btnRequestProgramData.Name = "btnRequestProgramData"
-        Me.btnRequestProgramData.Size = New System.Drawing.Size(140, 19)
+        Me.btnRequestProgramData.Size = New System.Drawing.Size(140, 23)
         Me.btnRequestProgramData.TabIndex = 0
         Me.btnRequestProgramData.Text = "Request Programs Test"
         Me.btnRequestProgramData.UseVisualStyleBackColor = True

@@ -12,6 +12,8 @@ Public Class formMyBoxDebug
         End Get
     End Property
     Private FileDir As String = ""
+    ' The debug files' folder: a fixed C:\Temp path has no drive to go to under Mono.
+    Private debugDir As String = IO.Path.Combine(IO.Path.GetTempPath, "DebugMyBox")
     Dim serviceclient As zalmeno.happy.ServiceClient
 
     ''' <summary>
@@ -44,12 +46,12 @@ Public Class formMyBoxDebug
         Dim Index As Integer
 
 
-        If Not Directory.Exists("C:\Temp\DebugMyBox\programdata") Then
-            Directory.CreateDirectory("C:\Temp\DebugMyBox\programdata")
+        If Not Directory.Exists(IO.Path.Combine(debugDir, "programdata")) Then
+            Directory.CreateDirectory(IO.Path.Combine(debugDir, "programdata"))
         End If
         ' The box's sample data is written out before the dialog opens, so it is serialized again
         ' even if the user cancels.
-        qBox.serializeQboxProgramSampledata("C:\Temp\DebugMyBox\programdata")
+        qBox.serializeQboxProgramSampledata(IO.Path.Combine(debugDir, "programdata"))
 
         Index = programID - 1
         Dim header As zalmeno.signedSampleMetaData = Nothing
@@ -146,7 +148,7 @@ Public Class formMyBoxDebug
                 ' This copy of the reference bytes exists only for comparing the byte streams
                 ' outside this form. The check below uses the in-memory array, and each call
                 ' overwrites the file.
-                path = "C:\Temp\DebugMyBox\datareffile"
+                path = IO.Path.Combine(debugDir, "datareffile")
                 Dim fs As System.IO.FileStream
                 fs = File.Open(path, FileMode.Create, FileAccess.Write)
                 fs.Write(dataByte, 0, dataByte.Length)
@@ -158,9 +160,9 @@ Public Class formMyBoxDebug
             End Try
         End If
         ' The file read here is the directory path with the program number appended, e.g.
-        ' "C:\Temp\DebugMyBox\programdata3" for program 3, not a file inside that directory.
-        If File.Exists("C:\Temp\DebugMyBox\programdata" + programID.ToString) And dataByte IsNot Nothing Then
-            sampleData = My.Computer.FileSystem.ReadAllBytes("C:\Temp\DebugMyBox\programdata" + programID.ToString)
+        ' "DebugMyBox\programdata3" in the temp folder for program 3, not a file inside that directory.
+        If File.Exists(IO.Path.Combine(debugDir, "programdata") + programID.ToString) And dataByte IsNot Nothing Then
+            sampleData = My.Computer.FileSystem.ReadAllBytes(IO.Path.Combine(debugDir, "programdata") + programID.ToString)
             If ByteArrayEqual(sampleData, dataByte) Then
                 Return True
             End If
@@ -271,7 +273,7 @@ Public Class formMyBoxDebug
         Dim count As Integer
         Dim info As String = "Box Status:" & vbCrLf
 
-        info = info & "Name: " & qBox.Name & vbCrLf
+        info = info & "Name: " & qBox.Name.TrimEnd(Chr(0)) & vbCrLf
         info = info & "Seriennummer: " & qBox.serialNumber & vbCrLf
         Dim program As zalmeno.QBox.QBox30.qbox3program
 
@@ -306,7 +308,7 @@ Public Class formMyBoxDebug
             If program.sampleCount > 0 Then
                 ' comment2 must hold at least 30 characters, because Substring(0, 30) throws on
                 ' anything shorter. Only the first 30 are shown.
-                info = info + program.comment1.TrimEnd() + " [" + program.comment2.Substring(0, 30).TrimEnd() + "]" + vbCrLf
+                info = info + program.comment1.TrimEnd(Chr(0)) + " [" + program.comment2.Substring(0, 30).TrimEnd(Chr(0)) + "]" + vbCrLf
             Else
                 info = info + "<leer>" + vbCrLf
             End If
@@ -334,7 +336,7 @@ Public Class formMyBoxDebug
         debugTextFileName = ""
         Me.Cursor = Cursors.WaitCursor
 
-        debugTextFileName = "C:\Temp\DebugMyBox\ServiceTest"
+        debugTextFileName = IO.Path.Combine(debugDir, "ServiceTest")
 
         If Not Directory.Exists(debugTextFileName) Then
             Directory.CreateDirectory(debugTextFileName)
