@@ -17,5 +17,12 @@ if [ -z "$DISPLAY" ]; then
   export DISPLAY=:98
 fi
 trap 'kill $pids 2>/dev/null' EXIT INT TERM
+# EBPATH=DIR: a test box's results folder (DIR/testbox holds its samples), given as the registry gives it.
+if [ -n "$EBPATH" ]; then
+  reg=$HOME/.mono/registry/CurrentUser/software/belnetia/general && mkdir -p "$reg"
+  printf '<values>\n<value name="EBPATH"\ntype="string">%s</value>\n</values>\n' "$EBPATH" > "$reg/values.xml"
+fi
 sleep 1
 unshare -m sh -c '[ ! -e /dev/ttyS0 ] || mount --bind /dev/null /dev/ttyS0 || exit 1; exec mono "$0"' 002_zalmenohappy/src/$bin/zalmenohappy.exe
+# A restart (Application.Restart) runs on in a new process: the stand-ins stay until it ends.
+while pgrep -f '[z]almenohappy.exe' >/dev/null; do sleep 1; done
