@@ -360,9 +360,9 @@ Partial Public Class formContentHappy
             ' A slot counts as used only when it holds samples. The comments of empty slots are
             ' ignored.
             If boxProgram.sampleCount > 0 Then
-                pItem.ProgramComment1 = boxProgram.comment1.TrimEnd
-                ' Only the first 30 characters of comment2 are kept, with trailing spaces trimmed.
-                pItem.ProgramComment2 = (boxProgram.comment2.Substring(0, 30).TrimEnd)
+                pItem.ProgramComment1 = boxProgram.comment1.TrimEnd(Chr(0), " "c)
+                ' Only the first 30 characters of comment2 are kept, trailing spaces and Chr(0) padding trimmed.
+                pItem.ProgramComment2 = (boxProgram.comment2.Substring(0, 30).TrimEnd(Chr(0), " "c))
                 ' The existing comments are what Reset restores in panelProgram_linkResetClicked.
                 pItem.ExistingComment1 = pItem.ProgramComment1
                 pItem.ExistingComment2 = pItem.ProgramComment2
@@ -605,7 +605,7 @@ Partial Public Class formContentHappy
         End If
     End Sub
 
-    Private Sub RecoverBoxDefaultPrograms_MenuItemOnClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnUpdConnection.Click
+    Private Sub RecoverBoxDefaultPrograms_MenuItemOnClicked(ByVal sender As Object, ByVal e As System.EventArgs)
         If LoadBoxRecoveryPrograms() = True Then
             Main.msgHandler.ShowMessage(MessageManager.MessageCode.msgError2022, , , , 101, "")
         Else

@@ -505,6 +505,9 @@ Partial Public Class formContentHappy
                                 ' The duration from the program data is stored as pauseDuration on
                                 ' the device slot.
                                 qBox.data.program(BoxProgramIndex).metaData.pauseDuration = lv_programData.duration
+                                ' The slot's names, as LoadExistingBoxData reads them back.
+                                qBox.data.program(BoxProgramIndex).comment1 = cProgramm.ProgramComment1
+                                qBox.data.program(BoxProgramIndex).comment2 = cProgramm.ProgramComment2
                                 logger.Debug("Set box update program #" & cProgramm.ProgramNumber.ToString & " - " & cProgramm.UpdateTherapy.Name & ": OK")
                             End If
                         Else
