@@ -164,3 +164,14 @@ Public Class Main
 		Application.Restart()
 	End Sub
 End Class
+
+''' <summary>
+''' An unqualified qBox in the forms names the namespace zalmeno.QBox: this reaches Main's box.
+''' </summary>
+Module MainBox
+	ReadOnly Property qBox() As zalmeno.QBox.QBox30
+		Get
+			Return Main.qBox
+		End Get
+	End Property
+End Module

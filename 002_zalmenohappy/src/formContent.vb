@@ -1,11 +1,5 @@
 Public Class formContent
     Inherits formWizard
-    ' An unqualified qBox names the namespace zalmeno.QBox: this reaches Main's box.
-    Private Shared ReadOnly Property qBox() As zalmeno.QBox.QBox30
-        Get
-            Return Main.qBox
-        End Get
-    End Property
 
     Protected programControls As Control.ControlCollection
     Protected boxConnector As zalmeno.QBox.qboxconnector

@@ -10,12 +10,6 @@ Imports System.Security.Cryptography
 
 Partial Public Class formContentHappy
     Inherits System.Windows.Forms.Form
-    ' An unqualified qBox names the namespace zalmeno.QBox: this reaches Main's box.
-    Private Shared ReadOnly Property qBox() As zalmeno.QBox.QBox30
-        Get
-            Return Main.qBox
-        End Get
-    End Property
 
     Private Function TryUserLogin(ByVal UserName As String, ByVal UserAuth As String, ByVal ShowMsg As Boolean) As UserLogin
 

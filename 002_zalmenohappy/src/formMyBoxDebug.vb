@@ -5,12 +5,6 @@ Imports zalmeno.file5ee
 Imports System.Web.Services.Protocols
 
 Public Class formMyBoxDebug
-    ' An unqualified qBox names the namespace zalmeno.QBox: this reaches Main's box.
-    Private Shared ReadOnly Property qBox() As zalmeno.QBox.QBox30
-        Get
-            Return Main.qBox
-        End Get
-    End Property
     Private FileDir As String = ""
     ' The debug files' folder: a fixed C:\Temp path has no drive to go to under Mono.
     Private debugDir As String = IO.Path.Combine(IO.Path.GetTempPath, "DebugMyBox")
