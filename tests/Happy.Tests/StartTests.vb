@@ -123,4 +123,20 @@ Public Class StartTests
         Assert.True(failed)
         Assert.NotNull(Main.qBox)
     End Sub
+
+    <Fact>
+    Sub Culture_comes_from_the_registry()
+        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\BelneTia\ZalmenoBox3")
+        Dim culture As String = Nothing
+        Try
+            key.SetValue("lng", "1")
+            Sta.Run(Sub()
+                        GetType(Main).GetMethod("setCulture", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)
+                        culture = Threading.Thread.CurrentThread.CurrentUICulture.Name
+                    End Sub)
+        Finally
+            key.DeleteValue("lng", False)
+        End Try
+        Assert.StartsWith("de", culture)
+    End Sub
 End Class
