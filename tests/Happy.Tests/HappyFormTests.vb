@@ -95,12 +95,12 @@ Public Class HappyFormTests
         ' also when idle: the wait screen may close within a tick
         AddHandler Application.Idle, AddressOf Drive
         Try
-            Sta.Run(Sub()
+            FormDriver.Drive(Sub()
                         Using t As New Timer With {.Interval = 100, .Enabled = True}
                             AddHandler t.Tick, AddressOf Drive
                             GetType(Main).GetMethod("start", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)
                         End Using
-                    End Sub, 60000)
+                    End Sub)
         Finally
             RemoveHandler Application.Idle, AddressOf Drive
         End Try
@@ -148,7 +148,7 @@ Public Class HappyFormTests
         Start("--name Anna --serial 10001", Sub(f) got.AddRange({f.C("txtBoxName").Text, f.C("lblBoxSerial").Text, f.C("picRecovery").Visible,
                                                                  String.Join(" ", Enumerable.Range(1, 5).Select(Function(n) f.C("panelProgram" & n).Enabled))}))
         Assert.Equal({"Anna", Res("Serialnumber") & " 10001", True, "False False False True True"}, got)
-        Assert.Equal({Text(MessageCode.msgError2001)}, Sta.Messages)
+        Assert.Equal({Text(MessageCode.msgError2001)}, Said)
     End Sub
 
     <Fact>
@@ -172,7 +172,7 @@ Public Class HappyFormTests
         Dim nodes As Integer = -1
         Start("--serial 10666", Sub(f) nodes = f.C("trvCategories").Nodes.Count)
         Assert.Equal(0, nodes)
-        Assert.Contains(Text(MessageCode.msgError2002), Sta.Messages)
+        Assert.Contains(Text(MessageCode.msgError2002), Said)
     End Sub
 
     <Fact>
@@ -215,7 +215,7 @@ Public Class HappyFormTests
                               End Sub)
         Assert.True(kept)
         Dim refused As String() = {Text(MessageCode.msgError2005), Text(MessageCode.msgError2008, "1", "3")}
-        Assert.Equal({Text(MessageCode.msgError2001)}.Concat(Enumerable.Repeat(refused, 4).SelectMany(Function(r) r)), Sta.Messages)
+        Assert.Equal({Text(MessageCode.msgError2001)}.Concat(Enumerable.Repeat(refused, 4).SelectMany(Function(r) r)), Said)
     End Sub
 
     <Fact>
@@ -267,7 +267,7 @@ Public Class HappyFormTests
                   End Sub)
         ' the login panel shows, as listed programs need a licence
         Assert.Equal({True, True, False, "anna geheim", False, False, False}, got)
-        Assert.Equal(Text(MessageCode.msgError2012), Sta.Messages.Last)
+        Assert.Equal(Text(MessageCode.msgError2012), Said.Last)
     End Sub
 
     <Fact>
@@ -284,7 +284,7 @@ Public Class HappyFormTests
                       got.AddRange({use.Checked, Main.qhappyClient.UseProxySettings, Main.qhappyClient.ProxyUrl})
                   End Sub)
         Assert.Equal({False, True, True, "proxy.local:3128"}, got)
-        Assert.Equal({Text(MessageCode.msgError2001), Text(MessageCode.msgError2010)}, Sta.Messages)
+        Assert.Equal({Text(MessageCode.msgError2001), Text(MessageCode.msgError2010)}, Said)
     End Sub
 
     <Fact>
@@ -302,7 +302,7 @@ Public Class HappyFormTests
                       look(f)
                       f.C("chkResetSettings").Checked = True
                   End Sub)
-        told = Sta.Messages.ToArray
+        told = Said.ToArray
         Start("", look)
         Assert.Equal("{Width=1000, Height=720} {X=20,Y=30} 300 False proxy.local", got(0))
         Assert.Matches("^{Width=900, Height=650} {X=\d+,Y=\d+} 250 True $", got(1))
@@ -331,7 +331,7 @@ Public Class HappyFormTests
                                       End Sub)
             Assert.Equal("Stille|Morgenruhe*", loaded)
             Assert.Equal({94, 95}, free)
-            Assert.Equal({Text(MessageCode.msgError2022)}, Sta.Messages)
+            Assert.Equal({Text(MessageCode.msgError2022)}, Said)
             Assert.Equal({"Anna", "Morgenruhe*", "Tiefe Entspannung*", "Frischer Start*", "", ""}, BoxContent(state))
         Finally
             File.Delete(state)
@@ -355,7 +355,7 @@ Public Class HappyFormTests
         Assert.False(Settings()("message_usagerate"))
         ' Mono 6.8's Process.Start(url) never reaches xdg-open ("Cannot find the specified file"): the info site
         ' ignores it, each help link tells it
-        Assert.Equal(3, Sta.Messages.Where(Function(m) m.StartsWith(Text(MessageCode.msgUnexpected))).Count)
-        Assert.Matches("Seriennummer: 10000001\r?\n.*\r?\nType: Enduser Box \(Happy Box\)\r?\nProgramme:\r?\n(Programmplatz \d: .*\r?\n){5}", Sta.Messages.Last)
+        Assert.Equal(3, Said.Where(Function(m) m.StartsWith(Text(MessageCode.msgUnexpected))).Count)
+        Assert.Matches("Seriennummer: 10000001\r?\n.*\r?\nType: Enduser Box \(Happy Box\)\r?\nProgramme:\r?\n(Programmplatz \d: .*\r?\n){5}", Said.Last)
     End Sub
 End Class

@@ -51,7 +51,7 @@ Public Class HappyRulesTests
     Sub Licence_needs_a_valid_login_for_obligatory_therapies_only()
         Dim allowed As New List(Of Boolean)
         Main.qBox = Nothing
-        Sta.Run(Sub()
+        Drive(Sub()
                     ' not logged in, as the portal stand-in always answers
                     Using f As New formContentHappy
                         For Each licence As TherapyItem.LicenseType In {TherapyItem.LicenseType.free, TherapyItem.LicenseType.obligatory}

@@ -49,7 +49,7 @@ Public Class StartTests
     Private Function Start(ByVal boxArgs As String, Optional ByVal after As Action(Of StartedContent) = Nothing) As DialogResult
         If boxArgs IsNot Nothing Then box = New StandInBox(PORT, boxArgs)
         Dim result As DialogResult
-        Sta.Run(Sub()
+        Drive(Sub()
                     Using f As New StartedContent(after)
                         result = f.ShowDialog()
                     End Using
@@ -109,7 +109,7 @@ Public Class StartTests
                                End Sub)
         Assert.True(failed)
         Assert.Null(Main.qBox)
-        Assert.Single(Sta.Messages)
+        Assert.Single(Said)
     End Sub
 
     <Fact>
@@ -130,7 +130,7 @@ Public Class StartTests
         Dim culture As String = Nothing
         Try
             key.SetValue("lng", "1")
-            Sta.Run(Sub()
+            Drive(Sub()
                         GetType(Main).GetMethod("setCulture", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)
                         culture = Threading.Thread.CurrentThread.CurrentUICulture.Name
                     End Sub)
