@@ -1476,52 +1476,62 @@ Public Class formContent
                 Me.DialogResult = Windows.Forms.DialogResult.Abort
             End If
         ElseIf (Control.ModifierKeys And Keys.Alt) <> 0 Then
-            Dim strBoxinfo As String
-            Dim prg As zalmeno.QBox.QBox30.qbox3program
-            Dim strTemp As String
-            Dim i As Integer
-
-            strBoxinfo = ("Box Status:" & vbNewLine)
-            strBoxinfo &= ("Box Seriennummer: " & qBox.serialNumber & vbNewLine)
-            strTemp = qBox.fwversion
-            If strTemp.Length > 0 Then strBoxinfo = strBoxinfo & "Firmware Version: " & strTemp & vbNewLine
-
-            strTemp = "Box Type: "
-            Select Case qBox.functionType
-                Case zalmeno.QBox.QBox30.QBoxFunctionType.enduser
-                    strTemp &= "Enduser Box (Happy Box)"
-                Case zalmeno.QBox.QBox30.QBoxFunctionType.medical
-                    strTemp &= "Medical Box (ZalmenoBox 3)"
-                Case zalmeno.QBox.QBox30.QBoxFunctionType.pollen
-                    strTemp &= "Pollenbox)"
-                Case zalmeno.QBox.QBox30.QBoxFunctionType.testbox
-                    strTemp &= "ZalmenoBox T"
-                Case zalmeno.QBox.QBox30.QBoxFunctionType.medicalPatient
-                    strTemp &= "Medical Box patient (ZalmenoBox 3)"
-                Case CType(254, zalmeno.QBox.QBox30.QBoxFunctionType)
-                    strTemp &= "ZalmenoBox S)"
-                Case Else
-                    strTemp &= "<unbekannt> (" & qBox.functionType.ToString & ")"
-            End Select
-            strBoxinfo &= strTemp & vbNewLine
-            strTemp = ""
-
-            strBoxinfo &= "Programme:" & vbNewLine
-            ' Slots are numbered from 1 in this text and read at index i - 1.
-            For i = 1 To qBox.ProgramCount
-                prg = qBox.data.program(i - 1)
-                strBoxinfo &= "Programmplatz " & i.ToString & ": "
-                If prg.sampleCount > 0 Then
-                    strBoxinfo &= prg.comment1.TrimEnd(Chr(0)) & " [" & prg.comment2.Substring(0, 30).TrimEnd(Chr(0)) & "]" & vbNewLine
-                Else
-                    strBoxinfo &= "<leer>" & vbNewLine
-                End If
-            Next
-
-            MessageBox.Show(strBoxinfo, "Zalmeno Box Status Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
-
+            ShowBoxInfo()
         End If
 
+    End Sub
+
+    Private Sub linkBoxInfo_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkBoxInfo.LinkClicked
+        ShowBoxInfo()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the box's serial, firmware, type and programs (the Box-Info link, or Alt+double-click on the help picture).
+    ''' </summary>
+    Private Sub ShowBoxInfo()
+        Dim strBoxinfo As String
+        Dim prg As zalmeno.QBox.QBox30.qbox3program
+        Dim strTemp As String
+        Dim i As Integer
+
+        strBoxinfo = ("Box Status:" & vbNewLine)
+        strBoxinfo &= ("Box Seriennummer: " & qBox.serialNumber & vbNewLine)
+        strTemp = qBox.fwversion
+        If strTemp.Length > 0 Then strBoxinfo = strBoxinfo & "Firmware Version: " & strTemp & vbNewLine
+
+        strTemp = "Box Type: "
+        Select Case qBox.functionType
+            Case zalmeno.QBox.QBox30.QBoxFunctionType.enduser
+                strTemp &= "Enduser Box (Happy Box)"
+            Case zalmeno.QBox.QBox30.QBoxFunctionType.medical
+                strTemp &= "Medical Box (ZalmenoBox 3)"
+            Case zalmeno.QBox.QBox30.QBoxFunctionType.pollen
+                strTemp &= "Pollenbox)"
+            Case zalmeno.QBox.QBox30.QBoxFunctionType.testbox
+                strTemp &= "ZalmenoBox T"
+            Case zalmeno.QBox.QBox30.QBoxFunctionType.medicalPatient
+                strTemp &= "Medical Box patient (ZalmenoBox 3)"
+            Case CType(254, zalmeno.QBox.QBox30.QBoxFunctionType)
+                strTemp &= "ZalmenoBox S)"
+            Case Else
+                strTemp &= "<unbekannt> (" & qBox.functionType.ToString & ")"
+        End Select
+        strBoxinfo &= strTemp & vbNewLine
+        strTemp = ""
+
+        strBoxinfo &= "Programme:" & vbNewLine
+        ' Slots are numbered from 1 in this text and read at index i - 1.
+        For i = 1 To qBox.ProgramCount
+            prg = qBox.data.program(i - 1)
+            strBoxinfo &= "Programmplatz " & i.ToString & ": "
+            If prg.sampleCount > 0 Then
+                strBoxinfo &= prg.comment1.TrimEnd(Chr(0)) & " [" & prg.comment2.Substring(0, 30).TrimEnd(Chr(0)) & "]" & vbNewLine
+            Else
+                strBoxinfo &= "<leer>" & vbNewLine
+            End If
+        Next
+
+        MessageBox.Show(strBoxinfo, "Zalmeno Box Status Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
     ''' <summary>

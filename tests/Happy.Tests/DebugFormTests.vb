@@ -26,9 +26,10 @@ Public Class DebugFormTests
     End Sub
 
     <Fact>
-    Sub Box_info_on_Alt_double_click_on_the_help_picture_and_help_links_without_their_documents()
+    Sub Box_info_on_its_link_and_on_Alt_double_click_on_the_help_picture_and_help_links_without_their_documents()
         Drive(Sub()
             Dim f As formContent = Content(Main.ProgramFunctionType.medical)
+            Fire(Field(f, "linkBoxInfo"), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
             Hold(Keys.Menu, True)
             Fire(f, "picHelp_DoubleClick", f, EventArgs.Empty)
             Hold(Keys.Menu, False)
@@ -36,8 +37,10 @@ Public Class DebugFormTests
             Fire(f, "linkHelp2_LinkClicked", Nothing, Nothing)
         End Sub)
         Assert.Contains("Box Seriennummer: 10000001", Said(0))
+        Assert.Contains("Box Type: Medical Box (ZalmenoBox 3)", Said(0))
         Assert.Contains("Programmplatz 1: Birke [Frühjahr", Said(0))
-        Assert.Equal({Res("OpenDocFileError1"), Res("OpenDocFileError1")}, Said.Skip(1).ToArray)
+        Assert.Equal(Said(0), Said(1))
+        Assert.Equal({Res("OpenDocFileError1"), Res("OpenDocFileError1")}, Said.Skip(2).ToArray)
     End Sub
 
     <Fact>
