@@ -1,10 +1,11 @@
 Module General
     Public APP_PATH As String
-    ' Return True to accept the certificate, False otherwise.
+    ' Return True to accept the certificate, False otherwise. Without the check against
+    ' config\server.crt the system's own validation decides.
     Public Function ValidateServerCertificate(ByVal sender As Object, ByVal certificate As System.Security.Cryptography.X509Certificates.X509Certificate, ByVal chain As System.Security.Cryptography.X509Certificates.X509Chain, ByVal sslPolicyErrors As System.Net.Security.SslPolicyErrors) As Boolean
 
         If My.Settings.validate_SSLcertificate = False Then
-            Return True
+            Return sslPolicyErrors = System.Net.Security.SslPolicyErrors.None
         End If
 
         Dim certificate_path As String

@@ -17,9 +17,9 @@ Public Class CertificateTests
         Return X509Certificate.CreateFromCertFile(CertFile(name))
     End Function
 
-    Private Shared Function Accepted(ByVal certificate As X509Certificate) As Boolean
+    Private Shared Function Accepted(ByVal certificate As X509Certificate, Optional ByVal errors As Security.SslPolicyErrors = Security.SslPolicyErrors.None) As Boolean
         Dim portal As New HappyPortalService()
-        Return ServicePointManager.ServerCertificateValidationCallback.Invoke(portal, certificate, Nothing, Security.SslPolicyErrors.None)
+        Return ServicePointManager.ServerCertificateValidationCallback.Invoke(portal, certificate, Nothing, errors)
     End Function
 
     ''' <summary>
@@ -30,8 +30,9 @@ Public Class CertificateTests
     End Sub
 
     <Fact>
-    Sub Validation_off_accepts_any_certificate()
+    Sub Validation_off_leaves_it_to_the_system_check()
         Assert.True(Accepted(Cert("other.crt")))
+        Assert.False(Accepted(Cert("other.crt"), Security.SslPolicyErrors.RemoteCertificateChainErrors))
     End Sub
 
     <Fact>
