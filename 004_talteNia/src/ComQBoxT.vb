@@ -159,6 +159,7 @@ Public NotInheritable Class ComQBoxT
                 Return enInitResponse.qboxWrongType
             End If
             qbox.InittickerInterval = 5000
+            RemoveHandler MyBase.BoxConnectionStateChanged, AddressOf QBoxTest_ConnectionStateChanged
             AddHandler MyBase.BoxConnectionStateChanged, AddressOf QBoxTest_ConnectionStateChanged
             ' Leaves a newly connected box in standby.
             CmdStopReplay()
@@ -318,6 +319,8 @@ Public NotInheritable Class ComQBoxT
                     qbox.InittickerReset = True
                     qbox.InittickerDisabled = False
                     If qbox.CurrentTestboxState <> enTestboxState.busy Then CmdDeleteAll = True
+                Else
+                    qbox.InittickerDisabled = False
                 End If
             End If
         Catch ex As Exception

@@ -39,6 +39,12 @@ Public Class ComQBoxTTests
         Assert.True(q.BoxConnected)
         Assert.Equal("TB-4711", q.SerialNumber)
         Assert.Equal("3.2.1", q.FWVersion)
+        ' found again by the same instance: one ConnectionStateChanged for each change
+        Dim changes As Integer
+        AddHandler q.ConnectionStateChanged, Sub() changes += 1
+        Assert.Equal(ComQBoxT.enInitResponse.qboxFound, q.initconnection())
+        q.closeconnection(False)
+        Assert.Equal(1, changes)
     End Sub
 
     <Fact>
