@@ -28,7 +28,7 @@ Public Class sample
     End Sub
     Public Sub New(ByVal meta As sampleMetaData)
         Me.new()
-        _meta = meta
+        Me.metaData = meta
     End Sub
 
     Public Sub New(ByVal meta As sampleMetaData, ByVal data As sampleData)
@@ -46,7 +46,10 @@ Public Class sample
             Return _meta
         End Get
         Set(ByVal value As sampleMetaData)
+            ' The handler moves to the new metadata, so its changes raise MetaDataChanged.
+            If _meta IsNot Nothing Then RemoveHandler _meta.Changed, AddressOf meta_changed
             _meta = value
+            If _meta IsNot Nothing Then AddHandler _meta.Changed, AddressOf meta_changed
             ' Raised on every assignment, even of the same instance or Nothing.
             OnMetaDataChanged()
         End Set

@@ -52,7 +52,7 @@ Public Class file5ee
                 buffer = New Byte(15) {}
                 s.Read(buffer, 0, 16)
                 stringbuf = System.Text.Encoding.Default.GetString(buffer)
-                lastmod = Date.ParseExact(stringbuf, "yyyyMMddTHHmmssZ", Globalization.CultureInfo.InvariantCulture).ToUniversalTime
+                lastmod = Date.ParseExact(stringbuf, "yyyyMMddTHHmmssZ", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AssumeUniversal).ToUniversalTime
             Catch ex As Exception
                 log.writeLine(Threading.Thread.CurrentThread.Name + ": " + ex.Message)
             End Try
@@ -117,7 +117,9 @@ Public Class file5ee
         If f.Exists Then
             If f.Length = 9002 Then
                 s = f.Open(FileMode.Open, FileAccess.Read, FileShare.Read)
-                file = loadFromStream(s, validate)
+                Using s
+                    file = loadFromStream(s, validate)
+                End Using
             Else
                 Throw New IOException("wrong file size")
             End If
@@ -252,7 +254,10 @@ Public Class file5eb
     Public Shared Function loadFromFile(ByVal f As FileInfo) As file5eb
         If f.Exists Then
             If f.Length = filelength Then
-                Dim file As file5eb = loadFromStream(f.Open(FileMode.Open, FileAccess.Read))
+                Dim file As file5eb
+                Using s As Stream = f.Open(FileMode.Open, FileAccess.Read)
+                    file = loadFromStream(s)
+                End Using
                 file.sample.metaData = New sampleMetaData(f.LastWriteTimeUtc, f.Name, "", "")
                 Return file
             Else
@@ -467,7 +472,7 @@ Public Class file5ec
             Throw New InvalidOperationException("Missing meta data or sample data. Nothing can be verified.")
         End If
 
-        sm = _filemeta
+        sm = New signedSampleMetaData(_filemeta, "")
         sm.fingerprint = New String(" "c, 16)
         vf = New file5ec(sm, _samples)
         vf.generateFingerprint()

@@ -173,7 +173,7 @@ Public Class sampleMetaData
                 Array.Copy(from, ptr, ba, 0, ba.Length)
                 ptr = ptr + ba.Length
                 s = System.Text.Encoding.Default.GetString(ba)
-                Me.lastmod = Date.ParseExact(s, lastmodFormat, Globalization.CultureInfo.InvariantCulture).ToUniversalTime
+                Me.lastmod = Date.ParseExact(s, lastmodFormat, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AssumeUniversal).ToUniversalTime
             End If
         Catch ex As Exception
             util.log.writeLine(Threading.Thread.CurrentThread.Name + ": " + ex.Message)
@@ -207,6 +207,7 @@ Public Class sampleMetaData
         Try
             'duration
             If durationLength > 0 Then
+                Me.duration = 0
                 For n = 0 To durationLength - 1
                     Me.duration = Me.duration + CInt(from(ptr + n) * 256 ^ n)
                 Next n
@@ -391,7 +392,6 @@ Public Class signedSampleMetaData : Inherits sampleMetaData
         Dim str As String
 
         ptr = MyBase.fromByteArray(from, lastmodFormat, comment1Length, comment2Length, serialLength, seperator, 0)
-        suppressChangedEvent = True
 
         If fingerprintFormat = hexOrPlain.plain Then
             ReDim ba(15)
@@ -405,9 +405,13 @@ Public Class signedSampleMetaData : Inherits sampleMetaData
         End If
         str = System.Text.Encoding.ASCII.GetString(ba)
         _fingerprint = str
+        ' Set only after the fingerprint is read: a short array or bad hex there throws without
+        ' leaving Changed suppressed.
+        suppressChangedEvent = True
 
         Try
             If durationLength > 0 Then
+                Me.duration = 0
                 For n = durationLength - 1 To 0 Step -1
                     Me.duration = Me.duration + CInt(from(ptr + n) * 256 ^ n)
                 Next

@@ -19,6 +19,19 @@ Public Class FileTests
         Return New FileInfo(path)
     End Function
 
+    ''' <summary>Runs body on a machine whose time zone is Europe/Berlin (UTC+1 in winter).</summary>
+    Friend Shared Sub InBerlin(ByVal body As Action)
+        Dim tz As String = Environment.GetEnvironmentVariable("TZ")
+        Environment.SetEnvironmentVariable("TZ", "Europe/Berlin")
+        TimeZoneInfo.ClearCachedData()
+        Try
+            body()
+        Finally
+            Environment.SetEnvironmentVariable("TZ", tz)
+            TimeZoneInfo.ClearCachedData()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub File5eeLoadsAndRefusesAWrongSize()
         Dim data As Byte() = QBox30Tests.pattern(5)
@@ -30,6 +43,9 @@ Public Class FileTests
         Assert.Equal("10002", ee.sample.metaData.serial)
         Assert.Equal("FINGERPRINT16chr", CType(ee.sample.metaData, signedSampleMetaData).fingerprint)
         Assert.Equal(data, ee.sample.sampleData.toByteArray)
+        ' the file's time is UTC on a machine in any zone, and the file is closed after loading
+        InBerlin(Sub() Assert.Equal(New Date(2024, 1, 2, 3, 4, 5), file5ee.loadFromFile(f).sample.metaData.lastmod))
+        File.Open(f.FullName, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
         ' without a dongle nothing can be verified
         Assert.Null(file5ee.loadFromFile(f, True))
         f = write("zt_short.5ee", New Byte(9000) {})
@@ -44,6 +60,7 @@ Public Class FileTests
         Dim eb As file5eb = file5eb.loadFromFile(f)
         Assert.Equal("zt_raw.5eb", eb.sample.metaData.comment1)
         Assert.Equal(data, eb.sample.sampleData.toByteArray)
+        File.ReadAllBytes(f.FullName)
         f = write("zt_long.5eb", data, New Byte() {0})
         Assert.Throws(Of IOException)(Function() file5eb.loadFromFile(f))
         f.Delete()

@@ -40,6 +40,10 @@ Public Class QBox30Tests
             Assert.Equal(0, q.data.sampleCount)
             Assert.Equal(QBox30.COMMENTLENGTH, q.data.program(4).comment2.Length)
             q.close()
+            ' opened again, the same instance reads the box anew
+            Assert.True(q.open(port))
+            Assert.True(StandInBox.WaitFor(Function() q.connectionState = QDeviceState.connected, 10000))
+            q.close()
         End Using
     End Sub
 

@@ -85,11 +85,6 @@ Public Class QBox30
     Public InittickerInterval As Integer
     Public InittickerDisabled As Boolean
 
-    Sub New()
-        MyBase.New()
-        cmdqueue = Queue.Synchronized(New Queue)
-    End Sub
-
     Protected Overrides Sub portsettings()
         MyBase.portsettings()
         port.BaudRate = 115200
@@ -265,6 +260,7 @@ Public Class QBox30
             If identifySent Then
                 _connState = QDeviceState.notconnected
                 abortWorker = True
+                identifySent = False
             Else
                 identifySent = True
                 setSync(syncState.identifying)
@@ -321,8 +317,10 @@ Public Class QBox30
             Case QBoxCommands.readName
                 _name = latin1.GetString(r)
                 nameChanged = False
-                ' Connected once identity and name are known: callers show the name right away.
+                ' Connected once identity and name are known: callers show the name right away. A
+                ' later open identifies the box anew.
                 _connState = QDeviceState.connected
+                identifySent = False
             Case QBoxCommands.readProgram
                 Dim p As New qbox3program
                 p.comment1 = latin1.GetString(r, 0, COMMENTLENGTH)

@@ -48,7 +48,7 @@ Public MustInherit Class cQBox
     Sub New()
         port = New SerialPort
         _connState = QDeviceState.notconnected
-        cmdqueue = New Queue
+        cmdqueue = Queue.Synchronized(New Queue)
     End Sub
 
     Protected port As SerialPort
@@ -146,7 +146,7 @@ Public MustInherit Class cQBox
 
     Protected Overridable Sub portsettings()
         With port
-            .BaudRate = 19600
+            .BaudRate = 19200
             .DataBits = 8
             .DtrEnable = False
             .RtsEnable = False
@@ -171,7 +171,7 @@ Public MustInherit Class cQBox
             If port.IsOpen Then
                 Throw New InvalidOperationException("Port already opened")
             End If
-            If portname.Length < 0 Then
+            If portname.Length = 0 Then
                 Throw New ArgumentException("portname is missing")
             End If
             port.PortName = portname
@@ -185,6 +185,7 @@ Public MustInherit Class cQBox
             port.Open()
             _connState = QDeviceState.connecting
 
+            abortWorker = False
             worker = New Thread(AddressOf Me.workloop)
             ' The port name in the thread name makes log lines traceable to a port.
             worker.Name = Me.GetType.Name & " worker " & port.PortName
@@ -244,7 +245,7 @@ Public MustInherit Class cQBox
     Sub enqueueCommand(ByVal cmd As c)
         If cmd Is Nothing Then Throw New ArgumentException("cmd must be an object with baseclass command")
         If cmdqueue Is Nothing Then
-            cmdqueue = New Queue
+            cmdqueue = Queue.Synchronized(New Queue)
         End If
         Me.cmdqueue.Enqueue(New CommandResponsePair(cmd))
         ' Every enqueue raises the maximum by 1, and every dequeue raises progress by 1.
@@ -256,17 +257,20 @@ Public MustInherit Class cQBox
     End Sub
 
     ''' <summary>
-    ''' OnDequeue fires before the command is sent.
+    ''' OnDequeue fires before the command is sent. Count and Dequeue run under the queue's lock, so
+    ''' a clearQueue on another thread cannot empty the queue between them.
     ''' </summary>
     Private Function dequeueCommandResponsePair() As CommandResponsePair
-        If cmdqueue.Count > 0 Then
-            Dim cmdrsp As CommandResponsePair
-            cmdrsp = DirectCast(cmdqueue.Dequeue, CommandResponsePair)
-            cmdrsp.command.OnDequeue()
-            Return cmdrsp
-        Else
-            Return Nothing
-        End If
+        SyncLock cmdqueue.SyncRoot
+            If cmdqueue.Count > 0 Then
+                Dim cmdrsp As CommandResponsePair
+                cmdrsp = DirectCast(cmdqueue.Dequeue, CommandResponsePair)
+                cmdrsp.command.OnDequeue()
+                Return cmdrsp
+            Else
+                Return Nothing
+            End If
+        End SyncLock
 
     End Function
 
@@ -361,7 +365,8 @@ Public MustInherit Class cQBox
     End Sub
 
     Protected Sub write(ByVal bytes() As Byte, ByVal timeout As Integer)
-        ' Set with Or and cleared with Xor. The Xor clears the flag only because it was set here.
+        ' Set with Or and cleared with And Not, also after a failed write, which leaves the flag off
+        ' even when close() reset the state meanwhile.
         _connState = _connState Or QDeviceState.writing
 
         Try
@@ -379,9 +384,9 @@ Public MustInherit Class cQBox
         Catch ex As Exception
             util.log.writeLine("port.Write() Exception: " & ex.Message)
             Throw ex
+        Finally
+            _connState = _connState And Not QDeviceState.writing
         End Try
-
-        _connState = _connState Xor QDeviceState.writing
     End Sub
 #End Region
 
@@ -402,25 +407,28 @@ Public MustInherit Class cQBox
         bytesread = 0
         If bytecount < 1024 Then readsize = bytecount
 
-        Do
-            If port.IsOpen Then
-                ' rsp.Length equals bytecount, so the offset is simply bytesread.
-                readcount = port.Read(rsp, rsp.Length - bytecount + bytesread, readsize)
-            Else
-                Return Nothing
-            End If
+        Try
+            Do
+                If port.IsOpen Then
+                    ' rsp.Length equals bytecount, so the offset is simply bytesread.
+                    readcount = port.Read(rsp, rsp.Length - bytecount + bytesread, readsize)
+                Else
+                    Return Nothing
+                End If
 
-            bytesread += readcount
-            If bytecount - bytesread < 1024 Then
-                readsize = bytecount - bytesread
-            End If
-            ' With a 4000 ms timeout, data that keeps trickling in still fails once 4000 ms have
-            ' passed in total.
-            If Environment.TickCount - starttick > timeout Then Throw New TimeoutException("manual timeout")
+                bytesread += readcount
+                If bytecount - bytesread < 1024 Then
+                    readsize = bytecount - bytesread
+                End If
+                ' With a 4000 ms timeout, data that keeps trickling in still fails once 4000 ms have
+                ' passed in total.
+                If Environment.TickCount - starttick > timeout Then Throw New TimeoutException("manual timeout")
 
-        Loop While readsize > 0
-
-        _connState = _connState Xor QDeviceState.reading
+            Loop While readsize > 0
+        Finally
+            ' Cleared also when the read times out, fails or finds the port closed.
+            _connState = _connState And Not QDeviceState.reading
+        End Try
 
         Return rsp
 

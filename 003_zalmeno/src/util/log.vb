@@ -8,9 +8,11 @@ Public NotInheritable Class log
     Public Shared Sub writeLine(ByVal message As String)
         'add information
         If Not (internalLogger Is Nothing) Then
-            ' Frame 1 is the caller of writeLine; its text prefixes the message.
+            ' Frame 1 is the caller of writeLine, frame 2 when that is the overload below; its text
+            ' prefixes the message.
             Dim sf As New System.Diagnostics.StackFrame(1, True)
             Dim m As System.Reflection.MethodBase = sf.GetMethod()
+            If m.DeclaringType Is GetType(log) Then sf = New System.Diagnostics.StackFrame(2, True)
 
             Dim info As String = sf.ToString()
 
