@@ -42,7 +42,7 @@ Public Class TherapyData
                 If Me.ContentLength = 9002 Then
                     Me.ContentType = ProgramContentType.content5ee
                     Return True
-                ElseIf Me.ContentLength = Me.SampleCount * 8962 + SampleHeaderSize5ec Then
+                ElseIf (Me.ContentLength - SampleHeaderSize5ec) Mod 8962 = 0 Then
                     Me.ContentType = ProgramContentType.content5ec
                     Return True
                 End If

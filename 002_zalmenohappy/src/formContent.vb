@@ -777,6 +777,7 @@ Public Class formContent
 
         If freecount <= 0 Then
             MsgBox(My.Resources.msgerror_2027, MsgBoxStyle.OkOnly)
+            Exit Sub
         End If
 
         ofd = New OpenFileDialog
@@ -809,7 +810,7 @@ Public Class formContent
         End Try
 
         If ofd.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            If ofd.FileName.Substring(ofd.FileName.LastIndexOf(".")) = ".5ec" Then
+            If IO.Path.GetExtension(ofd.FileName).ToLower = ".5ec" Then
                 Try
                     samples = zalmeno.file5ec.loadFromFile(New System.IO.FileInfo(ofd.FileName), False)
 
@@ -839,7 +840,7 @@ Public Class formContent
                 Finally
                     samples = Nothing
                 End Try
-            ElseIf ofd.FileName.Substring(ofd.FileName.LastIndexOf(".")) = ".5ee" Then
+            ElseIf IO.Path.GetExtension(ofd.FileName).ToLower = ".5ee" Then
                 Try
                     eb = zalmeno.file5ee.loadFromFile(New System.IO.FileInfo(ofd.FileName), False)
                     If eb IsNot Nothing Then
@@ -1471,11 +1472,12 @@ Public Class formContent
 
         ' Shift+double-click on a test box offers the reset and closes with Abort.
         ' Alt+double-click shows a status summary of the box.
-        If ((Control.ModifierKeys And Keys.Shift) <> 0) And (qBox.functionType = zalmeno.QBox.QBox30.QBoxFunctionType.testbox) Then
+        ' Without a box (the connecting screen) neither applies.
+        If ((Control.ModifierKeys And Keys.Shift) <> 0) AndAlso qBox IsNot Nothing AndAlso (qBox.functionType = zalmeno.QBox.QBox30.QBoxFunctionType.testbox) Then
             If MsgBox(My.Resources.ReallyDeleteBox, MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Me.DialogResult = Windows.Forms.DialogResult.Abort
             End If
-        ElseIf (Control.ModifierKeys And Keys.Alt) <> 0 Then
+        ElseIf (Control.ModifierKeys And Keys.Alt) <> 0 AndAlso qBox IsNot Nothing Then
             ShowBoxInfo()
         End If
 

@@ -250,6 +250,7 @@ Partial Public Class formContentHappy
 				logger.Fatal("Object NULL Reference: Main.qBox or cBoxPrograms or Main.qhappyClient are not set")
 				' When the form is shown as a dialog, setting DialogResult closes it with Cancel.
 				Me.DialogResult = Windows.Forms.DialogResult.Cancel
+				Exit Sub
 			End If
 
 			ControlEnable()

@@ -154,7 +154,7 @@ Partial Public Class formContentHappy
     Private Sub lvwTherapies_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles lvwTherapies.KeyPress
 
         If e.KeyChar = Microsoft.VisualBasic.ControlChars.Cr Then
-            If Not lvwTherapies.SelectedItems.Item(0) Is Nothing And Not cTherapies Is Nothing Then
+            If lvwTherapies.SelectedItems.Count > 0 AndAlso Not cTherapies Is Nothing Then
                 ' List rows start at 0 and cTherapies starts at 1, so the first row maps to
                 ' therapy 1.
                 Dim therapyNumber As Integer = lvwTherapies.SelectedItems.Item(0).Index + 1

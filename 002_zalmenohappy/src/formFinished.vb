@@ -152,6 +152,8 @@ Public Class formFinished
     Private Sub linkPrint_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkPrint.LinkClicked
 
         Dim doc As New System.Drawing.Printing.PrintDocument
+        ' The same half-inch margins as the preview.
+        doc.DefaultPageSettings.Margins = New Printing.Margins(50, 50, 50, 50)
         AddHandler doc.PrintPage, AddressOf doc_PrintPage
 
         Dim prtDlg As New PrintDialog()

@@ -76,9 +76,8 @@ Public Class formMyBoxDebug
 
         If fileDialog.ShowDialog() = DialogResult.OK Then
             FileDir = Path.GetDirectoryName(fileDialog.FileName)
-            ' The extension check is case-sensitive, so ".5EC" or ".5EE" takes the invalid-file
-            ' branch below.
-            If fileDialog.FileName.Substring(fileDialog.FileName.LastIndexOf(".")) = ".5ec" Then
+            ' The extension check ignores case, so ".5EC" and ".5EE" load too.
+            If Path.GetExtension(fileDialog.FileName).ToLower = ".5ec" Then
                 Try
                     faktory = zalmeno.file5ec.loadFromFile(New FileInfo(fileDialog.FileName), False)
                     If faktory IsNot Nothing Then
@@ -110,7 +109,7 @@ Public Class formMyBoxDebug
                     faktory = Nothing
                 End Try
 
-            ElseIf fileDialog.FileName.Substring(fileDialog.FileName.LastIndexOf(".")) = ".5ee" Then
+            ElseIf Path.GetExtension(fileDialog.FileName).ToLower = ".5ee" Then
                 Try
                     faktoree = zalmeno.file5ee.loadFromFile(New FileInfo(fileDialog.FileName), False)
                     If faktoree IsNot Nothing Then

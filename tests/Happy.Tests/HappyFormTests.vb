@@ -192,6 +192,11 @@ Public Class HappyFormTests
         Dim ways() As String = {"menu", "double-click", "Enter", "drag"}, names() As String = {"Morgenruhe", "Stille", "Frischer Start", "Tiefe Entspannung"}
         Dim got As New List(Of String)
         Start("", Sub(f)
+                      ' Enter with no therapy selected assigns nothing
+                      Dim lvw As ListView = f.C("lvwTherapies")
+                      lvw.SelectedItems.Clear()
+                      Fire(lvw, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
+                      got.Add(CStr(f.Slot(4).UpdateTherapy Is Nothing))
                       For i As Integer = 0 To 3
                           f.Key(If(i Mod 2 = 0, "4"c, "5"c))
                           f.Assign(ways(i), names(i))
@@ -199,7 +204,18 @@ Public Class HappyFormTests
                           got.Add(slot.UpdateTherapy.Name & " " & slot.UpdateStatus.ToString & " " & f.C("panelProgram" & slot.ProgramNumber).ProgramComment1)
                       Next
                   End Sub)
-        Assert.Equal(names.Select(Function(n) n & " update " & n), got)
+        Assert.Equal({"True"}.Concat(names.Select(Function(n) n & " update " & n)), got)
+    End Sub
+
+    <Fact>
+    Sub Shown_without_a_box_closes_with_Cancel()
+        Dim result As DialogResult
+        FormDriver.Drive(Sub()
+                             Using f As New formContentHappy
+                                 result = f.ShowDialog()
+                             End Using
+                         End Sub)
+        Assert.Equal(DialogResult.Cancel, result)
     End Sub
 
     <Fact>

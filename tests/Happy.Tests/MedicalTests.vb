@@ -56,20 +56,22 @@ Public Class MedicalTests
     <Fact>
     Sub Open_loads_5ee_and_5ec_files_where_they_fit_and_tells_what_it_refuses()
         Dim four As String = Write5ec(Path.Combine(dir, "four.5ec"), "Vier", 4), one As String = Write5ee(Path.Combine(dir, "one.5ee"), "Einzeln", "10001")
+        Dim three As String = Write5ec(Path.Combine(dir, "three.5ec"), "Drei", 3)
         Dim broken As String = Path.Combine(dir, "broken.5ec"), txt As String = Path.Combine(dir, "x.txt")
         File.WriteAllBytes(broken, New Byte(99) {})
         File.WriteAllText(txt, "")
         Dim counts As New List(Of Integer)
         Drive(Sub()
             Dim f As formContent = Content(Main.ProgramFunctionType.medical)
-            For Each n As Integer In {0, 2, 1, 0, 1, 0}
+            For Each n As Integer In {0, 2, 1, 0, 1, 0, 1, 0, 3}
                 Fire(f, "linkOpenClicked", Page(f, "panelProgram" & n), Nothing)
                 counts.Add(Main.qBox.data.program(n).sampleCount)
             Next
-        End Sub, four, one, four, four, txt, broken)
-        ' 4 in A and 1 in C leave room for 3: B refused; A again counts its own 4 as free
-        Assert.Equal({4, 1, 0, 4, 0, 0}, counts.ToArray)
-        Assert.Equal({Res("NotEnoughSpaceLeft").Replace("$free", "3").Replace("$length", "4"), Res("OpenQBoxFileInvalid"), Res("OpenQBoxFileError")}, Said.ToArray)
+        End Sub, four, one, four, four, txt, broken, three, four, one)
+        ' 4 in A and 1 in C leave room for 3: B refused; A again counts its own 4 as free; with the memory full (3 + 4 + 1)
+        ' D opens no file
+        Assert.Equal({4, 1, 0, 4, 0, 0, 3, 4, 0}, counts.ToArray)
+        Assert.Equal({Res("NotEnoughSpaceLeft").Replace("$free", "3").Replace("$length", "4"), Res("OpenQBoxFileInvalid"), Res("OpenQBoxFileError"), Res("msgerror_2027")}, Said.ToArray)
         Dim c As zalmeno.QBox.QBox30.qbox3program = Main.qBox.data.program(2)
         Assert.Equal({"Einzeln", "3600", "3600"}, {c.metaData.comment1.Trim, c.metaData.pauseDuration.ToString, c.samples(0).metaData.duration.ToString})
     End Sub

@@ -117,11 +117,17 @@ Public Class StartTests
         Dim failed As Boolean
         Assert.Equal(DialogResult.OK, Start(Nothing, Sub(f)
                                                          failed = f.FailureShown
+                                                         ' no box yet: a double-click on the help picture, also with Alt, does nothing
+                                                         Fire(f, "picHelp_DoubleClick", f, EventArgs.Empty)
+                                                         Hold(Keys.Menu, True)
+                                                         Fire(f, "picHelp_DoubleClick", f, EventArgs.Empty)
+                                                         Hold(Keys.Menu, False)
                                                          box = New StandInBox(PORT, "--type enduser")
                                                          f.Retry()
                                                      End Sub))
         Assert.True(failed)
         Assert.NotNull(Main.qBox)
+        Assert.Empty(Said)
     End Sub
 
     <Fact>
