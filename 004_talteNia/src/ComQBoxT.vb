@@ -6,7 +6,7 @@ Imports zalmeno.QBox.QBox30
 ''' <summary>
 ''' Only this class is exposed to COM, because the base class is marked ComVisible(False).
 ''' </summary>
-<Microsoft.VisualBasic.ComClass("62ad96c0-588b-4dea-8d68-7571a681e991", "0047ec5e-8e3f-4596-be16-a2dd230ed6ed", "8839b941-8814-41a3-b712-371a87a6262e")> _
+<Microsoft.VisualBasic.ComClass(ComQBoxT.ClassId, ComQBoxT.InterfaceId, ComQBoxT.EventsId)> _
 Public NotInheritable Class ComQBoxT
     Inherits QBoxCtrl
 
