@@ -19,7 +19,7 @@ Public NotInheritable Class ComQBoxT
     Public Const EventsId As String = "8839b941-8814-41a3-b712-371a87a6262e"
 #End Region
 
-#Region "Enumms"
+#Region "Enums"
     Public Enum enDeviceModeState As Byte
         Standby = 0
         ReplayActive = 1
