@@ -78,7 +78,7 @@ Public Class QBox30
     Private _remaining As Integer = -1
     Private _data As New qbox3data(0)
     Private identifySent, finishPending As Boolean
-    Private inFlight As c
+    Private inFlight As command
     Private tick As Integer = Environment.TickCount
 
     ''' <summary>Milliseconds between status commands while the queue is empty; 0 sends none.</summary>
@@ -171,14 +171,14 @@ Public Class QBox30
 #End Region
 
 #Region " issuing commands "
-    Private Function issue(ByVal code As QBoxCommands, ByVal payload() As Byte) As c
-        Dim cmd As New c(New frame(code, payload))
+    Private Function issue(ByVal code As QBoxCommands, ByVal payload() As Byte) As command
+        Dim cmd As New command(New frame(code, payload))
         AddHandler cmd.dequeued, AddressOf cmd_dequeued
         enqueueCommand(cmd)
         Return cmd
     End Function
     Private Sub cmd_dequeued(ByVal sender As Object, ByVal e As EventArgs)
-        inFlight = CType(sender, c)
+        inFlight = CType(sender, command)
     End Sub
 
     ''' <summary>
@@ -286,7 +286,7 @@ Public Class QBox30
         Return New frameResponse
     End Function
 
-    Protected Overrides Sub write(ByVal cmd As c)
+    Protected Overrides Sub write(ByVal cmd As command)
         port.DiscardInBuffer()
         MyBase.write(cmd)
     End Sub

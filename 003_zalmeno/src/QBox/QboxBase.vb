@@ -6,7 +6,7 @@ Namespace QBox
 ''' Command wrapper. The bytes live in the shared data container, and this class adds the
 ''' per-command retry and timeout settings and the dequeue and processed events.
 ''' </summary>
-Public Class c
+Public Class command
     Public Const DEFAULT_RETRYCOUNT As Integer = 2 'send command max. 2 times
     Public Const DEFAULT_RESPONSETIMEOUT As Integer = 4000 'use max. 4000ms for command response
     Public Const DEFAULT_SENDTIMEOUT As Integer = 2000 'use max. 2000ms for send()
@@ -157,22 +157,22 @@ End Class
 
 Public Class CommandResponsePair
 
-    Private _cmd As c
+    Private _cmd As command
     Private _rsp As response
 
     Sub New()
 
     End Sub
-    Sub New(ByVal cmd As c)
+    Sub New(ByVal cmd As command)
         Me.New()
         _cmd = cmd
     End Sub
 
-    Property command() As c
+    Property command() As command
         Get
             Return _cmd
         End Get
-        Set(ByVal value As c)
+        Set(ByVal value As command)
             _cmd = value
         End Set
     End Property

@@ -242,7 +242,7 @@ Public MustInherit Class cQBox
 
     Protected cmdqueue As Queue
 
-    Sub enqueueCommand(ByVal cmd As c)
+    Sub enqueueCommand(ByVal cmd As command)
         If cmd Is Nothing Then Throw New ArgumentException("cmd must be an object with baseclass command")
         If cmdqueue Is Nothing Then
             cmdqueue = Queue.Synchronized(New Queue)
@@ -358,7 +358,7 @@ Public MustInherit Class cQBox
 #End Region
 
 #Region " send command bytes "
-    Protected Overridable Sub write(ByVal cmd As c)
+    Protected Overridable Sub write(ByVal cmd As command)
         Dim data As Byte()
         data = cmd.toByteArray
         write(data, cmd.sendTimeout)
@@ -439,7 +439,7 @@ Public MustInherit Class cQBox
     ''' repeats with the whole buffer until it asks for 0. For example, a request for 4 header bytes
     ''' followed by 10 more ends with a 14-byte buffer.
     ''' </summary>
-    Protected Overridable Function read(ByVal answerToCmd As c) As response
+    Protected Overridable Function read(ByVal answerToCmd As command) As response
         Dim rsp(-1) As Byte, toRead(-1) As Byte, numRead As Integer
         Dim fromdatacontainer As response
 
