@@ -22,12 +22,12 @@ Public Class file5ee
 
     Shared Function loadFromStream(ByVal s As Stream) As file5ee
         Dim buffer As Byte()
-        Dim stringbuf, stringdata As String
+        Dim stringbuf As String
         Dim data As Byte() = New Byte() {}
-        Dim sana As String = ""
-        Dim prodsernr As String = ""
-        Dim prodserial As String = ""
-        Dim lastmodstr As String = ""
+        Dim comment1 As String = ""
+        Dim comment2 As String = ""
+        Dim serial As String = ""
+        Dim fingerprint As String = ""
         Dim lastmod As Date
         Dim meta As sampleMetaData
         Dim f As file5ee
@@ -62,8 +62,8 @@ Public Class file5ee
                 buffer = New Byte(99) {}
                 s.Read(buffer, 0, 100)
                 stringbuf = System.Text.Encoding.Default.GetString(buffer)
-                sana = stringbuf.Substring(0, 50).Replace(Chr(160), Chr(32))
-                prodsernr = stringbuf.Substring(50, 50).Replace(Chr(160), Chr(32))
+                comment1 = stringbuf.Substring(0, 50).Replace(Chr(160), Chr(32))
+                comment2 = stringbuf.Substring(50, 50).Replace(Chr(160), Chr(32))
             Catch ex As Exception
                 log.writeLine(Threading.Thread.CurrentThread.Name + ": " + ex.Message)
             End Try
@@ -73,7 +73,7 @@ Public Class file5ee
                 buffer = New Byte(24) {}
                 s.Read(buffer, 0, 25)
                 stringbuf = System.Text.Encoding.Default.GetString(buffer)
-                prodserial = stringbuf.Trim
+                serial = stringbuf.Trim
             Catch ex As Exception
                 log.writeLine(Threading.Thread.CurrentThread.Name + ": " + ex.Message)
             End Try
@@ -82,8 +82,7 @@ Public Class file5ee
                 'fingerprint (16 characters)
                 buffer = New Byte(15) {}
                 s.Read(buffer, 0, 16)
-                stringdata = System.Text.Encoding.Default.GetString(buffer)
-                lastmodstr = stringdata
+                fingerprint = System.Text.Encoding.Default.GetString(buffer)
             Catch ex As Exception
                 log.writeLine(Threading.Thread.CurrentThread.Name + ": " + ex.Message)
             End Try
@@ -96,7 +95,7 @@ Public Class file5ee
                 log.writeLine(Threading.Thread.CurrentThread.Name + ": " + ex.Message)
             End Try
 
-            meta = New signedSampleMetaData(lastmod, sana, prodsernr, prodserial, lastmodstr)
+            meta = New signedSampleMetaData(lastmod, comment1, comment2, serial, fingerprint)
             f = New file5ee(meta, data)
 
 
@@ -115,7 +114,7 @@ Public Class file5ee
         Dim file As file5ee
 
         If f.Exists Then
-            If f.Length = 9002 Then
+            If f.Length = filelength Then
                 s = f.Open(FileMode.Open, FileAccess.Read, FileShare.Read)
                 Using s
                     file = loadFromStream(s, validate)
