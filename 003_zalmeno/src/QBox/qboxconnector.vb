@@ -11,30 +11,30 @@ Public Class qboxconnector
     Function connectAvailable() As QBox30
 
         Dim cnt As Integer
-        Dim port As QBox30
-        Dim ss, s As String
+        Dim box As QBox30
+        Dim portNames, s As String
 
-        ss = ""
+        portNames = ""
         For Each s In SerialPort.GetPortNames
-            ss = ss & s & " "
+            portNames = portNames & s & " "
         Next
-        util.log.writeLine(Threading.Thread.CurrentThread.Name & ": connectAvailable() - " & ss)
+        util.log.writeLine(Threading.Thread.CurrentThread.Name & ": connectAvailable() - " & portNames)
 
         For Each s In SerialPort.GetPortNames
-            port = New QBox30
-            port.open(s)
+            box = New QBox30
+            box.open(s)
             cnt = 0
             ' Waits up to 250 x 10 ms, about 2.5 s per port, while the connecting flag stays set.
-            Do While (port.connectionState And QDeviceState.connecting) = QDeviceState.connecting And cnt < 250
+            Do While (box.connectionState And QDeviceState.connecting) = QDeviceState.connecting And cnt < 250
                 System.Threading.Thread.Sleep(10)
                 cnt += 1
             Loop
 
-            If (port.connectionState And QDeviceState.connected) = QDeviceState.connected Then
-                Return port
+            If (box.connectionState And QDeviceState.connected) = QDeviceState.connected Then
+                Return box
             Else
-                port.close()
-                port = Nothing
+                box.close()
+                box = Nothing
             End If
         Next s
 
