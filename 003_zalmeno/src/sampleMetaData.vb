@@ -389,7 +389,6 @@ Public Class signedSampleMetaData : Inherits sampleMetaData
         Dim ptr As Integer
         Dim ba As Byte()
         Dim n As Integer
-        Dim str As String
 
         ptr = MyBase.fromByteArray(from, lastmodFormat, comment1Length, comment2Length, serialLength, seperator, 0)
 
@@ -403,8 +402,7 @@ Public Class signedSampleMetaData : Inherits sampleMetaData
             ba = otherUtils.hexStringToByteArray(System.Text.Encoding.ASCII.GetString(ba))
             ptr += 32
         End If
-        str = System.Text.Encoding.ASCII.GetString(ba)
-        _fingerprint = str
+        _fingerprint = System.Text.Encoding.ASCII.GetString(ba)
         ' Set only after the fingerprint is read: a short array or bad hex there throws without
         ' leaving Changed suppressed.
         suppressChangedEvent = True

@@ -62,9 +62,7 @@ Public MustInherit Class cQBox
     End Property
     ReadOnly Property portinfo() As serialportInfo
         Get
-            Dim info As serialportInfo
-            info = New serialportInfo(Me.port)
-            Return info
+            Return New serialportInfo(Me.port)
         End Get
     End Property
 
@@ -359,9 +357,7 @@ Public MustInherit Class cQBox
 
 #Region " send command bytes "
     Protected Overridable Sub write(ByVal cmd As command)
-        Dim data As Byte()
-        data = cmd.toByteArray
-        write(data, cmd.sendTimeout)
+        write(cmd.toByteArray, cmd.sendTimeout)
     End Sub
 
     Protected Sub write(ByVal bytes() As Byte, ByVal timeout As Integer)
