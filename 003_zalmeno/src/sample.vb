@@ -372,18 +372,18 @@ Public Class file5ec
         'split file content to samples
         ReDim buf(elementsize - 1)
         Array.Copy(filebuffer, headersize, buf, 0, elementsize)
-        Dim rend As Integer
+        Dim bytesRead As Integer
         Do
             ReDim mhex(elementsize - 1)
-            rend = s.Read(mhex, mhex.Length - elementsize, elementsize)
-            If rend > 0 And rend < elementsize Then Throw New IO.EndOfStreamException("file5ec.loadFromStream unexpectedly reached end of stream on reading sample data")
-            If rend = elementsize Then
+            bytesRead = s.Read(mhex, mhex.Length - elementsize, elementsize)
+            If bytesRead > 0 And bytesRead < elementsize Then Throw New IO.EndOfStreamException("file5ec.loadFromStream unexpectedly reached end of stream on reading sample data")
+            If bytesRead = elementsize Then
                 mbuf = buf
                 ReDim buf(mbuf.Length + mhex.Length - 1)
                 Array.Copy(mbuf, buf, mbuf.Length)
                 Array.Copy(mhex, 0, buf, mbuf.Length, mhex.Length)
             End If
-        Loop While rend > 0
+        Loop While bytesRead > 0
 
         ReDim samples(buf.Length \ elementsize - 1)
         For n = 0 To samples.Length - 1

@@ -24,12 +24,12 @@ Public NotInheritable Class log
     End Sub
 
     Public Shared Sub writeLine(ByVal message As String, ByVal use As logger)
-        Dim o As logger
-        o = _logger
+        Dim previous As logger
+        previous = _logger
         ' Swaps in use as the only logger for this one message, then restores the previous chain.
         _logger = use
         writeLine(message)
-        _logger = o
+        _logger = previous
     End Sub
 
     Public Shared Sub addLogger(ByVal add As logger)
