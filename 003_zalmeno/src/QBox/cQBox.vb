@@ -436,7 +436,7 @@ Public MustInherit Class cQBox
     ''' followed by 10 more ends with a 14-byte buffer.
     ''' </summary>
     Protected Overridable Function read(ByVal answerToCmd As command) As response
-        Dim rsp(-1) As Byte, toRead(-1) As Byte, numRead As Integer
+        Dim rsp(-1) As Byte, received(-1) As Byte, missing As Integer
         Dim fromdatacontainer As response
 
         Try
@@ -445,15 +445,15 @@ Public MustInherit Class cQBox
 
             Do
                 'determine how many more bytes are necessary to construct the expected response
-                numRead = fromdatacontainer.fromByteArray(rsp)
-                If numRead > 0 Then
-                    ReDim Preserve rsp(rsp.Length + numRead - 1)                            ' increase size of rsp() to fit bytes-to-read
-                    toRead = read(numRead, answerToCmd.responseTimeout)         ' allocate buffer for data and read content
+                missing = fromdatacontainer.fromByteArray(rsp)
+                If missing > 0 Then
+                    ReDim Preserve rsp(rsp.Length + missing - 1)                            ' increase size of rsp() to fit bytes-to-read
+                    received = read(missing, answerToCmd.responseTimeout)         ' allocate buffer for data and read content
                     ' New bytes are appended after those already received.
-                    Array.Copy(toRead, 0, rsp, rsp.Length - numRead, numRead)
+                    Array.Copy(received, 0, rsp, rsp.Length - missing, missing)
                 End If
 
-            Loop While numRead > 0
+            Loop While missing > 0
             'all expected data has been received
             Return fromdatacontainer
         Catch ex As IO.IOException
