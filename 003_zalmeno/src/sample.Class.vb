@@ -6,7 +6,7 @@ Public Class sample
     ''' <summary>
     ''' Stays Nothing until set when built without data.
     ''' </summary>
-    Dim _sample As sampleData = Nothing
+    Dim _sampleData As sampleData = Nothing
 
     Event SampleDataChanged As EventHandler
     Event MetaDataChanged As EventHandler
@@ -33,12 +33,12 @@ Public Class sample
 
     Public Sub New(ByVal meta As sampleMetaData, ByVal data As sampleData)
         Me.New(meta)
-        _sample = data
+        _sampleData = data
     End Sub
 
     Public Sub New(ByVal meta As sampleMetaData, ByVal data() As Byte)
         Me.New(meta)
-        _sample = New sampleData(data)
+        _sampleData = New sampleData(data)
     End Sub
 
     Public Property metaData() As sampleMetaData
@@ -57,10 +57,10 @@ Public Class sample
 
     Public Property sampleData() As sampleData
         Get
-            Return _sample
+            Return _sampleData
         End Get
         Set(ByVal value As sampleData)
-            _sample = value
+            _sampleData = value
             ' Raised on every assignment, even of the same instance or Nothing.
             OnSampleDataChanged()
         End Set
