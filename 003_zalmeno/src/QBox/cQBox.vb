@@ -62,9 +62,7 @@ Public MustInherit Class cQBox
     End Property
     ReadOnly Property portinfo() As serialportInfo
         Get
-            Dim info As serialportInfo
-            info = New serialportInfo(Me.port)
-            Return info
+            Return New serialportInfo(Me.port)
         End Get
     End Property
 
@@ -242,7 +240,7 @@ Public MustInherit Class cQBox
 
     Protected cmdqueue As Queue
 
-    Sub enqueueCommand(ByVal cmd As c)
+    Sub enqueueCommand(ByVal cmd As command)
         If cmd Is Nothing Then Throw New ArgumentException("cmd must be an object with baseclass command")
         If cmdqueue Is Nothing Then
             cmdqueue = Queue.Synchronized(New Queue)
@@ -358,10 +356,8 @@ Public MustInherit Class cQBox
 #End Region
 
 #Region " send command bytes "
-    Protected Overridable Sub write(ByVal cmd As c)
-        Dim data As Byte()
-        data = cmd.toByteArray
-        write(data, cmd.sendTimeout)
+    Protected Overridable Sub write(ByVal cmd As command)
+        write(cmd.toByteArray, cmd.sendTimeout)
     End Sub
 
     Protected Sub write(ByVal bytes() As Byte, ByVal timeout As Integer)
@@ -439,8 +435,8 @@ Public MustInherit Class cQBox
     ''' repeats with the whole buffer until it asks for 0. For example, a request for 4 header bytes
     ''' followed by 10 more ends with a 14-byte buffer.
     ''' </summary>
-    Protected Overridable Function read(ByVal answerToCmd As c) As response
-        Dim rsp(-1) As Byte, toRead(-1) As Byte, numRead As Integer
+    Protected Overridable Function read(ByVal answerToCmd As command) As response
+        Dim rsp(-1) As Byte, received(-1) As Byte, missing As Integer
         Dim fromdatacontainer As response
 
         Try
@@ -449,15 +445,15 @@ Public MustInherit Class cQBox
 
             Do
                 'determine how many more bytes are necessary to construct the expected response
-                numRead = fromdatacontainer.fromByteArray(rsp)
-                If numRead > 0 Then
-                    ReDim Preserve rsp(rsp.Length + numRead - 1)                            ' increase size of rsp() to fit bytes-to-read
-                    toRead = read(numRead, answerToCmd.responseTimeout)         ' allocate buffer for data and read content
+                missing = fromdatacontainer.fromByteArray(rsp)
+                If missing > 0 Then
+                    ReDim Preserve rsp(rsp.Length + missing - 1)                            ' increase size of rsp() to fit bytes-to-read
+                    received = read(missing, answerToCmd.responseTimeout)         ' allocate buffer for data and read content
                     ' New bytes are appended after those already received.
-                    Array.Copy(toRead, 0, rsp, rsp.Length - numRead, numRead)
+                    Array.Copy(received, 0, rsp, rsp.Length - missing, missing)
                 End If
 
-            Loop While numRead > 0
+            Loop While missing > 0
             'all expected data has been received
             Return fromdatacontainer
         Catch ex As IO.IOException
