@@ -28,7 +28,7 @@ Public Class CategoryList
                 If Not (_CategoryList.Contains(CStr(Items(i).Number))) Then
                     ' Hit list, recovery, news and revisions categories are always switched to the
                     ' defined order. This changes the caller's item objects as well.
-                    If Items(i).Type = 2 Or Items(i).Type = 3 Or Items(i).Type = 4 Or Items(i).Type = 5 Then
+                    If Items(i).Type = CategoryItem.CategoryTypes.hitlist Or Items(i).Type = CategoryItem.CategoryTypes.recovery Or Items(i).Type = CategoryItem.CategoryTypes.news Or Items(i).Type = CategoryItem.CategoryTypes.revisions Then
                         Items(i).SortBy = CategoryItem.SortByOrder.defined
                     End If
                     _CategoryList.Add(Items(i), CStr(Items(i).Number))

@@ -107,7 +107,7 @@ Public Class formFinished
         top += 50
         ' Indents the program block by 20. The indent is taken back after the loop so the footer
         ' starts at the left margin.
-        left += 5 * (2 * 2)
+        left += 20
         For index As Integer = 0 To Main.qBox.data.programCount - 1
             Dim prg = Main.qBox.data.program(index)
             '*****************************************
@@ -132,7 +132,7 @@ Public Class formFinished
 
             top += font.SizeInPoints * 2
         Next
-        left -= 5 * (2 * 2)
+        left -= 20
 
         'Ab hier ganz links
         ' Print footer last...

@@ -357,7 +357,7 @@ Public Class formMyBoxDebug
 
                 For countCat = 1 To catList.Count
                     cat = catList(countCat)
-                    If cat.Type = 0 Or cat.Type = 3 Then
+                    If cat.Type = zalmeno.happy.CategoryItem.CategoryTypes.complete Or cat.Type = zalmeno.happy.CategoryItem.CategoryTypes.recovery Then
                         therapyList = New zalmeno.happy.TherapyList(serviceclient.RequestTherapies("", cat.Number, cat.SortBy))
 
                         If Not therapyList Is Nothing Then
