@@ -72,7 +72,7 @@ Public Class Main
 
 	Private Shared Sub start()
 		Dim frmMain As Form = New formContent
-		Dim frm As Form
+		Dim frm As formWait
 		Dim frmFin As Form
 		Dim restart As Boolean
 		Dim writeout As Boolean
@@ -85,9 +85,9 @@ Public Class Main
 				qBox.issueDeleteAllCommand(False)
 				frm = New formWait
 				If qBox.functionType = QBox30.QBoxFunctionType.testbox Then
-					CType(frm, formWait).mode = formWait.waitMode.format
+					frm.mode = formWait.waitMode.format
 				Else
-					CType(frm, formWait).mode = formWait.waitMode.deleteall
+					frm.mode = formWait.waitMode.deleteall
 				End If
 				If frm.ShowDialog = Windows.Forms.DialogResult.Yes Then
 					restart = True
@@ -112,10 +112,9 @@ Public Class Main
 			' Writing starts before the wait form is shown. Its Yes result depends on
 			' WriteFinished.
 			frm = New formWait
-			CType(frm, formWait).mode = formWait.waitMode.write
+			frm.mode = formWait.waitMode.write
 			qBox.writeChanges()
-			Dim result As DialogResult = frm.ShowDialog
-			If result = Windows.Forms.DialogResult.Yes Then
+			If frm.ShowDialog = Windows.Forms.DialogResult.Yes Then
 				If Not qBox Is Nothing Then
 					qBox.close()
 				End If

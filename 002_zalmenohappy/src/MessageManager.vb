@@ -264,8 +264,7 @@ Public Class MessageManager
                                 Optional ByVal data2 As String = "", _
                                 Optional ByVal sourceID As Integer = 0, _
                                 Optional ByVal comment As String = "") As DialogResult
-        Dim data As New MessageBoxData
-        data = GetMessage(code)
+        Dim data As MessageBoxData = GetMessage(code)
         ' Unknown code: shows the unhandled text, with data1 and data2 on the next line separated
         ' by two spaces.
         If data.Text.Length > 0 Then

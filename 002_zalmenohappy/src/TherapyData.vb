@@ -63,8 +63,7 @@ Public Class TherapyData
                     Dim d As Integer = (Me.ContentLength - SampleHeaderSize5ec)
 
                     If d > SampleLength Then
-                        Dim check As Double = d / SampleLength
-                        Return CInt(check)
+                        Return CInt(d / SampleLength)
                     ElseIf d = SampleLength Then
                         Return 1
                     End If

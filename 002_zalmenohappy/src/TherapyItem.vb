@@ -144,8 +144,7 @@ Public Class TherapyItem
                     Dim SampleLength As Integer = 8962
                     Dim d As Integer = (Me.ExpectedContentLength - SampleHeaderSize5ec)
                     If d > SampleLength Then
-                        Dim check As Double = d / SampleLength
-                        Return CInt(check)
+                        Return CInt(d / SampleLength)
                     ElseIf d = SampleLength Then
                         Return 1
                     End If

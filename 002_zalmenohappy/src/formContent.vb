@@ -1113,7 +1113,7 @@ Public Class formContent
                 ' Start requires the box to be idle, the selection to be enabled and no issued
                 ' commands still unanswered. The list is disabled first, so a second click cannot
                 ' start a second replay.
-                If (qBox.CurrentTestboxState = zalmeno.QBox.QBox30.enTestboxState.Idle) And CType(oTestbox, panelTestSample).SampleSelectionEnabled And (qBox.UnprocessedIssuedCmds <= 0) Then
+                If (qBox.CurrentTestboxState = zalmeno.QBox.QBox30.enTestboxState.Idle) And oTestbox.SampleSelectionEnabled And (qBox.UnprocessedIssuedCmds <= 0) Then
 
                     oTestbox.SampleSelectionEnabled = False
                     ' The source sample is card_<name>.5ee in tbpath; for example, the name "X1"
@@ -1158,7 +1158,7 @@ Public Class formContent
                     ' Any failure re-enables the list. After a successful start it stays disabled
                     ' until TestboxStateHandler reports idle.
                     If bStarted = False Then
-                        CType(oTestbox, panelTestSample).SampleSelectionEnabled = True
+                        oTestbox.SampleSelectionEnabled = True
                     End If
                 End If
             End If
@@ -1230,7 +1230,7 @@ Public Class formContent
                     Try
                         finfo.Delete()
                     Catch ex As Exception
-                        MessageBox.Show(My.Resources.DeleteQBoxFileError.Replace("$name", finfo.Name.ToString))
+                        MessageBox.Show(My.Resources.DeleteQBoxFileError.Replace("$name", finfo.Name))
                     End Try
                 End If
             End If
@@ -1242,7 +1242,7 @@ Public Class formContent
                     Try
                         finfo.Delete()
                     Catch ex As Exception
-                        MessageBox.Show(My.Resources.DeleteQBoxFileError.Replace("$name", finfo.Name.ToString))
+                        MessageBox.Show(My.Resources.DeleteQBoxFileError.Replace("$name", finfo.Name))
                     End Try
                 End If
             End If
@@ -1261,7 +1261,7 @@ Public Class formContent
 
                                         finfo.Delete()
                                     Catch ex As Exception
-                                        MessageBox.Show(My.Resources.DeleteQBoxFileError.Replace("$name", finfo.Name.ToString))
+                                        MessageBox.Show(My.Resources.DeleteQBoxFileError.Replace("$name", finfo.Name))
                                     End Try
                                 End If
                             End If
@@ -1277,7 +1277,7 @@ Public Class formContent
 
                                         finfo.Delete()
                                     Catch ex As Exception
-                                        MessageBox.Show(My.Resources.DeleteQBoxFileError.Replace("$name", finfo.Name.ToString))
+                                        MessageBox.Show(My.Resources.DeleteQBoxFileError.Replace("$name", finfo.Name))
                                     End Try
                                 End If
                             End If

@@ -121,14 +121,14 @@ Public Class formFinished
             '*****************************************
             'Line1 (MetaData)
             font = New Font(FontFamily.GenericSansSerif, 11, FontStyle.Regular, GraphicsUnit.Point)
-            gfx.DrawString(CType(prg.metaData, zalmeno.sampleMetaData).comment1, font, Brushes.Black, left, top) 'Line1 (MetaData)
+            gfx.DrawString(prg.metaData.comment1, font, Brushes.Black, left, top) 'Line1 (MetaData)
             ' Moves down by the measured text height plus a gap of one font size.
-            top += (font.SizeInPoints * 1) + gfx.MeasureString(CType(prg.metaData, zalmeno.sampleMetaData).comment1, font).Height
+            top += font.SizeInPoints + gfx.MeasureString(prg.metaData.comment1, font).Height
 
             '*****************************************
             'Line2 (MetaData)
-            gfx.DrawString(CType(prg.metaData, zalmeno.sampleMetaData).comment2, font, Brushes.Black, left, top) 'Line2 (MetaData)
-            top += (font.SizeInPoints * 1) + gfx.MeasureString(CType(prg.metaData, zalmeno.sampleMetaData).comment2, font).Height
+            gfx.DrawString(prg.metaData.comment2, font, Brushes.Black, left, top) 'Line2 (MetaData)
+            top += font.SizeInPoints + gfx.MeasureString(prg.metaData.comment2, font).Height
 
             top += font.SizeInPoints * 2
         Next
