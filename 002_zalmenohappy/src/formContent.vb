@@ -338,15 +338,15 @@ Public Class formContent
                 CreateContentUI()
                 UpdateData()
 
-                For Each am As Control In panelMain.Controls
-                    If am.GetType = GetType(panelProgram) Then
-                        AddHandler CType(am, panelProgram).Opened, AddressOf Me.panelDrop_Opened
-                        AddHandler CType(am, panelProgram).BeforeOpen, AddressOf Me.panelDrop_BeforeOpen
-                        AddHandler CType(am, panelProgram).BeforeClose, AddressOf Me.panelDrop_BeforeClose
-                        AddHandler CType(am, panelProgram).Closed, AddressOf Me.panelDrop_Closed
-                        AddHandler CType(am, panelProgram).linkOpenClicked, AddressOf Me.linkOpenClicked
-                        AddHandler CType(am, panelProgram).linkDeleteClicked, AddressOf Me.linkDeleteClicked
-                        AddHandler CType(am, panelProgram).commentsChanged, AddressOf Me.commentsChanged
+                For Each c As Control In panelMain.Controls
+                    If c.GetType = GetType(panelProgram) Then
+                        AddHandler CType(c, panelProgram).Opened, AddressOf Me.panelDrop_Opened
+                        AddHandler CType(c, panelProgram).BeforeOpen, AddressOf Me.panelDrop_BeforeOpen
+                        AddHandler CType(c, panelProgram).BeforeClose, AddressOf Me.panelDrop_BeforeClose
+                        AddHandler CType(c, panelProgram).Closed, AddressOf Me.panelDrop_Closed
+                        AddHandler CType(c, panelProgram).linkOpenClicked, AddressOf Me.linkOpenClicked
+                        AddHandler CType(c, panelProgram).linkDeleteClicked, AddressOf Me.linkDeleteClicked
+                        AddHandler CType(c, panelProgram).commentsChanged, AddressOf Me.commentsChanged
                     End If
                 Next
 
@@ -379,21 +379,21 @@ Public Class formContent
             If bProgramChangeHandled Then Return
 
             bProgramChangeHandled = True
-            For Each am As Control In panelMain.Controls
-                If am.GetType = GetType(panelProgram) Then
+            For Each c As Control In panelMain.Controls
+                If c.GetType = GetType(panelProgram) Then
                     ' The handler is detached because UpdateData writes into the comment text
                     ' boxes. Their TextChanged would otherwise push the same comments back into
                     ' qBox.data and raise ProgramChanged again.
-                    RemoveHandler CType(am, panelProgram).commentsChanged, AddressOf Me.commentsChanged
+                    RemoveHandler CType(c, panelProgram).commentsChanged, AddressOf Me.commentsChanged
                 End If
             Next
 
             UpdateData()
 
             ' Handlers are attached again only after the panels hold the new data.
-            For Each am As Control In panelMain.Controls
-                If am.GetType = GetType(panelProgram) Then
-                    AddHandler CType(am, panelProgram).commentsChanged, AddressOf Me.commentsChanged
+            For Each c As Control In panelMain.Controls
+                If c.GetType = GetType(panelProgram) Then
+                    AddHandler CType(c, panelProgram).commentsChanged, AddressOf Me.commentsChanged
                 End If
             Next
 
@@ -683,20 +683,20 @@ Public Class formContent
 
         panelMain.AutoScroll = False
         panelMain.VerticalScroll.Visible = True
-        ' s1 and s2 stay in fields because panelDrop_Closed applies the same padding again later.
-        s1 = panelMain.ClientSize
+        ' The two sizes stay in fields because panelDrop_Closed applies the same padding again later.
+        clientSizeScrollShown = panelMain.ClientSize
         panelMain.VerticalScroll.Visible = False
-        s2 = panelMain.ClientSize
+        clientSizeScrollHidden = panelMain.ClientSize
         panelMain.AutoScroll = True
         ' Measures the vertical scrollbar's width by reading the client size with the scrollbar
         ' shown and then hidden. That width is kept as right padding, so the program panels keep
         ' the same width whether or not the scrollbar appears. Example: client widths of 341 and
         ' 358 give a right padding of 17.
-        panelMain.Padding = New Padding(panelMain.Padding.Left, panelMain.Padding.Top, Math.Abs(s1.Width - s2.Width), panelMain.Padding.Bottom)
+        panelMain.Padding = New Padding(panelMain.Padding.Left, panelMain.Padding.Top, Math.Abs(clientSizeScrollShown.Width - clientSizeScrollHidden.Width), panelMain.Padding.Bottom)
         panelMain.Visible = True
     End Sub
 
-    Dim s1, s2 As Size
+    Dim clientSizeScrollShown, clientSizeScrollHidden As Size
     Protected Sub panelDrop_BeforeOpen(ByVal sender As Object, ByVal e As EventArgs)
         ' Layout of every child stays suspended while a panel opens and resumes in
         ' panelDrop_Opened. Each BeforeOpen needs its matching Opened, or the children stay
@@ -728,7 +728,7 @@ Public Class formContent
         If panelMain.VerticalScroll.Visible = False Then
             ' Once a panel has closed and the scrollbar is gone, the reserved right padding from
             ' CreateContentUI is restored.
-            panelMain.Padding = New Padding(panelMain.Padding.Left, panelMain.Padding.Top, Math.Abs(s1.Width - s2.Width), panelMain.Padding.Bottom)
+            panelMain.Padding = New Padding(panelMain.Padding.Left, panelMain.Padding.Top, Math.Abs(clientSizeScrollShown.Width - clientSizeScrollHidden.Width), panelMain.Padding.Bottom)
         End If
 
         For Each c As Control In panelMain.Controls
@@ -764,8 +764,8 @@ Public Class formContent
     ''' </summary>
     Protected Sub linkOpenClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
 
-        Dim cP As panelProgram = CType(sender, panelProgram)
-        Dim programnumber As Integer = CType(cP.Name.Substring(cP.Name.Length - 1), Integer)
+        Dim slotPanel As panelProgram = CType(sender, panelProgram)
+        Dim programnumber As Integer = CType(slotPanel.Name.Substring(slotPanel.Name.Length - 1), Integer)
         ' The slot's current samples count as free, because loading replaces them. Example:
         ' capacity 200, 150 used in total, 30 in this slot, so 80 are free.
         Dim freecount As Integer = qBox.maxSampleCount - qBox.data.sampleCount + qBox.data.program(programnumber).sampleCount
@@ -797,7 +797,7 @@ Public Class formContent
                 ofd.InitialDirectory = "C:\5e_pro\5eb"
             End If
         End Try
-        ofd.Title = String.Concat(My.Resources.OpenQBoxFileTitle, " """, cP.Text, """")
+        ofd.Title = String.Concat(My.Resources.OpenQBoxFileTitle, " """, slotPanel.Text, """")
         ofd.CheckFileExists = True
         Try
             ' A file passed as the first command-line argument is preselected. With no arguments
@@ -887,23 +887,23 @@ Public Class formContent
 
     End Sub
     Protected Sub linkDeleteClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        Dim cP As panelProgram = CType(sender, panelProgram)
-        Dim programnumber As Integer = CType(cP.Name.Substring(cP.Name.Length - 1), Integer)
+        Dim slotPanel As panelProgram = CType(sender, panelProgram)
+        Dim programnumber As Integer = CType(slotPanel.Name.Substring(slotPanel.Name.Length - 1), Integer)
 
         ' The user confirms first. Assigning Nothing empties the slot, the same step used before
         ' loading.
-        If MsgBox(Replace(My.Resources.ReallyDeleteProgram, "$name", cP.Text), MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+        If MsgBox(Replace(My.Resources.ReallyDeleteProgram, "$name", slotPanel.Text), MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             qBox.data.program(programnumber) = Nothing
         End If
     End Sub
     Protected Sub commentsChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim cP As panelProgram = CType(sender, panelProgram)
-        Dim programnumber As Integer = CType(cP.Name.Substring(cP.Name.Length - 1), Integer)
+        Dim slotPanel As panelProgram = CType(sender, panelProgram)
+        Dim programnumber As Integer = CType(slotPanel.Name.Substring(slotPanel.Name.Length - 1), Integer)
 
         ' Runs on every keystroke in either text box of the panel, and both comments are written
         ' each time.
-        qBox.data.program(programnumber).comment1 = cP.ProgramComment1
-        qBox.data.program(programnumber).comment2 = cP.ProgramComment2
+        qBox.data.program(programnumber).comment1 = slotPanel.ProgramComment1
+        qBox.data.program(programnumber).comment2 = slotPanel.ProgramComment2
     End Sub
 
     Private Sub cmdConnect_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -925,7 +925,7 @@ Public Class formContent
         txtBoxName.Text = qBox.Name
         ' VB array bounds are inclusive, so each array has programCount + 1 entries: one per slot
         ' plus the trailing "free" slice.
-        Dim [handles](qBox.data.programCount) As String
+        Dim texts(qBox.data.programCount) As String
         Dim programinfos(qBox.data.programCount) As String
         Dim values(qBox.data.programCount) As Decimal
         Dim displacement(qBox.data.programCount) As Single
@@ -950,9 +950,9 @@ Public Class formContent
             ' Slices for slots with 3 or fewer samples get no text label. Their tooltip still
             ' shows the count.
             If p.sampleCount > 3 Then
-                [handles](nP) = Chr(65 + nP)
+                texts(nP) = Chr(65 + nP)
             Else
-                [handles](nP) = ""
+                texts(nP) = ""
             End If
             ' Tooltip text, for example "B: 12" for slot 1 holding 12 samples.
             programinfos(nP) = Chr(65 + nP) & ": " & p.sampleCount.ToString
@@ -962,7 +962,7 @@ Public Class formContent
             ' for the free slice. With 6 colours and 6 slots, slot 5 reuses the colour of slot 0.
             colors(nP) = pieColors(nP Mod (pieColors.Length - 1))
         Next
-        [handles](qBox.data.programCount) = My.Resources.free
+        texts(qBox.data.programCount) = My.Resources.free
         ' Free memory is the capacity minus the samples in all slots. Example: maxSampleCount 200
         ' with 150 used gives 50.
         values(qBox.data.programCount) = qBox.maxSampleCount - qBox.data.sampleCount
@@ -972,7 +972,7 @@ Public Class formContent
 
         Me.pieMemory.Values = values
         Me.pieMemory.SliceRelativeDisplacements = displacement
-        Me.pieMemory.Texts = [handles]
+        Me.pieMemory.Texts = texts
         Me.pieMemory.ToolTips = programinfos
         Me.pieMemory.Colors = colors
     End Sub
