@@ -263,7 +263,7 @@ Public Class formMyBoxDebug
     End Sub
 
     Private Sub ShowBoxInfo()
-        Dim count As Integer
+        Dim slot As Integer
         Dim info As String = "Box Status:" & vbCrLf
 
         info = info & "Name: " & qBox.Name.TrimEnd(Chr(0)) & vbCrLf
@@ -271,33 +271,33 @@ Public Class formMyBoxDebug
         Dim program As zalmeno.QBox.QBox30.qbox3program
 
         'Firmware version string
-        Dim fwversion As String = qBox.fwversion
-        If fwversion.Length > 0 Then
-            info = info & "Firmware Version: " + fwversion & vbCrLf
+        Dim line As String = qBox.fwversion
+        If line.Length > 0 Then
+            info = info & "Firmware Version: " + line & vbCrLf
         End If
 
-        fwversion = "Type: "
+        line = "Type: "
         ' Any other function type is shown with its ToString value after "<unbekannt>".
         Select Case qBox.functionType
             Case zalmeno.QBox.QBox30.QBoxFunctionType.enduser
-                fwversion += "Enduser Box (Happy Box)"
+                line += "Enduser Box (Happy Box)"
             Case zalmeno.QBox.QBox30.QBoxFunctionType.medical
-                fwversion += "Medical Box (ZalmenoBox 3)"
+                line += "Medical Box (ZalmenoBox 3)"
             Case zalmeno.QBox.QBox30.QBoxFunctionType.pollen
-                fwversion += "Pollenbox)"
+                line += "Pollenbox)"
             Case zalmeno.QBox.QBox30.QBoxFunctionType.testbox
-                fwversion += "ZalmenoBox T"
+                line += "ZalmenoBox T"
             Case Else
-                fwversion += "<unbekannt> (" + qBox.functionType.ToString() + ")"
+                line += "<unbekannt> (" + qBox.functionType.ToString() + ")"
         End Select
-        info = info & fwversion & vbCrLf
+        info = info & line & vbCrLf
 
         'programmplätze
-        fwversion = ""
+        line = ""
         info = info & "Programme:" & vbCrLf
-        For count = 1 To qBox.ProgramCount
-            program = qBox.data.program(count - 1)
-            info = info + "Programmplatz " + count.ToString() + ": "
+        For slot = 1 To qBox.ProgramCount
+            program = qBox.data.program(slot - 1)
+            info = info + "Programmplatz " + slot.ToString() + ": "
             If program.sampleCount > 0 Then
                 ' comment2 must hold at least 30 characters, because Substring(0, 30) throws on
                 ' anything shorter. Only the first 30 are shown.
