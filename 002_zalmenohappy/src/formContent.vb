@@ -2531,8 +2531,7 @@ Public Class formContent
 
 #Region "Paint"
         Private Sub panelList_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
-            Dim w, h As Single
-            w = e.ClipRectangle.Width
+            Dim h As Single
             h = e.ClipRectangle.Height
             Dim g As Graphics
             g = e.Graphics

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports zalmeno.DataConversion
 Imports zalmeno.file5ec
 Imports zalmeno.file5ee
 Imports System.Web.Services.Protocols
@@ -37,7 +36,6 @@ Public Class formMyBoxDebug
         Dim sampleData() As Byte
         Dim faktoryData() As Byte = Nothing
         Dim dataByte() As Byte = Nothing
-        Dim Index As Integer
 
 
         If Not Directory.Exists(IO.Path.Combine(debugDir, "programdata")) Then
@@ -46,9 +44,6 @@ Public Class formMyBoxDebug
         ' The box's sample data is written out before the dialog opens, so it is serialized again
         ' even if the user cancels.
         qBox.serializeQboxProgramSampledata(IO.Path.Combine(debugDir, "programdata"))
-
-        Index = programID - 1
-        Dim header As zalmeno.signedSampleMetaData = Nothing
 
         Dim fileDialog As New OpenFileDialog
         fileDialog.DereferenceLinks = True
@@ -127,7 +122,6 @@ Public Class formMyBoxDebug
                 End Try
             Else
                 'weder faktory noch faktoree file
-                header = Nothing
                 ' Here dataByte stays Nothing, and so does a cancelled dialog. Both end in False,
                 ' and the caller then reports "not identical".
                 MsgBox(My.Resources.OpenQBoxFileInvalid, MsgBoxStyle.Exclamation)
@@ -322,7 +316,7 @@ Public Class formMyBoxDebug
         Dim debugText As String = ""
         Dim debugTextFileName As String
         Dim auth As New zalmeno.happy.ServiceClient.UserLogin
-        Dim countCat, countTherapy, countTh As Integer
+        Dim countCat, countTherapy As Integer
         Dim therapyData As zalmeno.happy.TherapyData
         Dim therapyList As zalmeno.happy.TherapyList
 
