@@ -1106,19 +1106,19 @@ Public Class formContent
         Dim bStarted As Boolean
         Dim ebremote As zalmeno.file5ee
 
-        Dim oTestbox As panelTestSample = CType(programControls.Item("panelSelectTest"), panelTestSample)
+        Dim oTestSample As panelTestSample = CType(programControls.Item("panelSelectTest"), panelTestSample)
 
         If buttonindex = panelTestSample.TestButtonsIndex.TestStart Then
-            If oTestbox IsNot Nothing Then
+            If oTestSample IsNot Nothing Then
                 ' Start requires the box to be idle, the selection to be enabled and no issued
                 ' commands still unanswered. The list is disabled first, so a second click cannot
                 ' start a second replay.
-                If (qBox.CurrentTestboxState = zalmeno.QBox.QBox30.enTestboxState.Idle) And oTestbox.SampleSelectionEnabled And (qBox.UnprocessedIssuedCmds <= 0) Then
+                If (qBox.CurrentTestboxState = zalmeno.QBox.QBox30.enTestboxState.Idle) And oTestSample.SampleSelectionEnabled And (qBox.UnprocessedIssuedCmds <= 0) Then
 
-                    oTestbox.SampleSelectionEnabled = False
+                    oTestSample.SampleSelectionEnabled = False
                     ' The source sample is card_<name>.5ee in tbpath; for example, the name "X1"
                     ' gives "card_X1.5ee".
-                    Dim szFileremote As String = "card_" & oTestbox.SelectecdSampleName & ".5ee"
+                    Dim szFileremote As String = "card_" & oTestSample.SelectecdSampleName & ".5ee"
                     Dim szPath As String = IO.Path.Combine(tbpath, szFileremote)
 
                     If IO.File.Exists(szPath) Then
@@ -1158,7 +1158,7 @@ Public Class formContent
                     ' Any failure re-enables the list. After a successful start it stays disabled
                     ' until TestboxStateHandler reports idle.
                     If bStarted = False Then
-                        oTestbox.SampleSelectionEnabled = True
+                        oTestSample.SampleSelectionEnabled = True
                     End If
                 End If
             End If
@@ -1170,8 +1170,8 @@ Public Class formContent
             ' OK stops the replay and copies the sample into the results. The list is refreshed
             ' only when the copy reports success.
             qBox.issueStopReplayCommand()
-            If oTestbox IsNot Nothing Then
-                If AddSampleToTestResults(oTestbox.SelectecdSampleName) Then
+            If oTestSample IsNot Nothing Then
+                If AddSampleToTestResults(oTestSample.SelectecdSampleName) Then
                     Dim listing As panelSampleResults = CType(programControls.Item("panelTestResults"), panelSampleResults)
                     listing.SampleListRefresh()
 
@@ -1189,26 +1189,26 @@ Public Class formContent
     End Sub
 
     Private Sub TestboxStateHandler(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim oTestbox As panelTestSample = CType(programControls.Item("panelSelectTest"), panelTestSample)
+        Dim oTestSample As panelTestSample = CType(programControls.Item("panelSelectTest"), panelTestSample)
         ' BeginInvoke calls an EventHandler without arguments with the form as sender and
         ' EventArgs.Empty, so sender is not Nothing on that path.
-        If (sender IsNot Nothing) And (oTestbox IsNot Nothing) Then
+        If (sender IsNot Nothing) And (oTestSample IsNot Nothing) Then
             Select Case qBox.CurrentTestboxState
                 Case zalmeno.QBox.QBox30.enTestboxState.Idle
                     ' Back at idle, Start is enabled only if a sample is still selected.
-                    If oTestbox.SelectecdSampleName.Length > 0 Then
-                        oTestbox.SetButtonsStatus(True, False, False)
+                    If oTestSample.SelectecdSampleName.Length > 0 Then
+                        oTestSample.SetButtonsStatus(True, False, False)
                     Else
-                        oTestbox.SetButtonsStatus(False, False, False)
+                        oTestSample.SetButtonsStatus(False, False, False)
                     End If
-                    oTestbox.FlashStartButton(False)
-                    oTestbox.SampleSelectionEnabled = True
+                    oTestSample.FlashStartButton(False)
+                    oTestSample.SampleSelectionEnabled = True
                 Case zalmeno.QBox.QBox30.enTestboxState.Replaying
-                    oTestbox.SampleSelectionEnabled = False
+                    oTestSample.SampleSelectionEnabled = False
                     ' The parameter order is Start, OK, Stop. While replaying, all three are
                     ' enabled and the Start image blinks.
-                    oTestbox.SetButtonsStatus(True, True, True)
-                    oTestbox.FlashStartButton(True)
+                    oTestSample.SetButtonsStatus(True, True, True)
+                    oTestSample.FlashStartButton(True)
             End Select
         End If
     End Sub
