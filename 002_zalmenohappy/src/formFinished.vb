@@ -11,9 +11,8 @@ Public Class formFinished
 
         Dim doc As New System.Drawing.Printing.PrintDocument
         doc.DocumentName = My.Resources.InfoSheet
-        Dim mDocMargins As New Printing.Margins(50, 50, 50, 50)
         ' Standard-Margins setzen: 0.5 Zoll
-        doc.DefaultPageSettings.Margins = mDocMargins
+        doc.DefaultPageSettings.Margins = New Printing.Margins(50, 50, 50, 50)
         ' Druckseite angeben
         AddHandler doc.PrintPage, AddressOf doc_PrintPage
 
