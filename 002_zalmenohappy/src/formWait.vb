@@ -43,8 +43,8 @@ Public Class formWait
 		AddHandler Main.qBox.ProgressChanged, AddressOf qbox_ProgressChanged
 		AddHandler Main.qBox.WriteFinished, AddressOf qbox_WriteFinished
 		If (Main.EnabledProgramType = Main.ProgramFunctionType.enduser) Then
-			URL = Global.zalmeno.happy.My.Resources.string108_UrlHappySite
-			URLtext = Global.zalmeno.happy.My.Resources.string105_LinkHappyWebsite
+			URL = My.Resources.string108_UrlHappySite
+			URLtext = My.Resources.string105_LinkHappyWebsite
 		End If
 	End Sub
 
