@@ -11,9 +11,8 @@ Public Class formFinished
 
         Dim doc As New System.Drawing.Printing.PrintDocument
         doc.DocumentName = My.Resources.InfoSheet
-        Dim mDocMargins As New Printing.Margins(50, 50, 50, 50)
         ' Standard-Margins setzen: 0.5 Zoll
-        doc.DefaultPageSettings.Margins = mDocMargins
+        doc.DefaultPageSettings.Margins = New Printing.Margins(50, 50, 50, 50)
         ' Druckseite angeben
         AddHandler doc.PrintPage, AddressOf doc_PrintPage
 
@@ -107,7 +106,7 @@ Public Class formFinished
         top += 50
         ' Indents the program block by 20. The indent is taken back after the loop so the footer
         ' starts at the left margin.
-        left += 5 * (2 * 2)
+        left += 20
         For index As Integer = 0 To Main.qBox.data.programCount - 1
             Dim prg = Main.qBox.data.program(index)
             '*****************************************
@@ -121,18 +120,18 @@ Public Class formFinished
             '*****************************************
             'Line1 (MetaData)
             font = New Font(FontFamily.GenericSansSerif, 11, FontStyle.Regular, GraphicsUnit.Point)
-            gfx.DrawString(CType(prg.metaData, zalmeno.sampleMetaData).comment1, font, Brushes.Black, left, top) 'Line1 (MetaData)
+            gfx.DrawString(prg.metaData.comment1, font, Brushes.Black, left, top) 'Line1 (MetaData)
             ' Moves down by the measured text height plus a gap of one font size.
-            top += (font.SizeInPoints * 1) + gfx.MeasureString(CType(prg.metaData, zalmeno.sampleMetaData).comment1, font).Height
+            top += font.SizeInPoints + gfx.MeasureString(prg.metaData.comment1, font).Height
 
             '*****************************************
             'Line2 (MetaData)
-            gfx.DrawString(CType(prg.metaData, zalmeno.sampleMetaData).comment2, font, Brushes.Black, left, top) 'Line2 (MetaData)
-            top += (font.SizeInPoints * 1) + gfx.MeasureString(CType(prg.metaData, zalmeno.sampleMetaData).comment2, font).Height
+            gfx.DrawString(prg.metaData.comment2, font, Brushes.Black, left, top) 'Line2 (MetaData)
+            top += font.SizeInPoints + gfx.MeasureString(prg.metaData.comment2, font).Height
 
             top += font.SizeInPoints * 2
         Next
-        left -= 5 * (2 * 2)
+        left -= 20
 
         'Ab hier ganz links
         ' Print footer last...

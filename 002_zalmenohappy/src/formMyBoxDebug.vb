@@ -1,5 +1,4 @@
 Imports System.IO
-Imports zalmeno.DataConversion
 Imports zalmeno.file5ec
 Imports zalmeno.file5ee
 Imports System.Web.Services.Protocols
@@ -37,7 +36,6 @@ Public Class formMyBoxDebug
         Dim sampleData() As Byte
         Dim faktoryData() As Byte = Nothing
         Dim dataByte() As Byte = Nothing
-        Dim Index As Integer
 
 
         If Not Directory.Exists(IO.Path.Combine(debugDir, "programdata")) Then
@@ -46,9 +44,6 @@ Public Class formMyBoxDebug
         ' The box's sample data is written out before the dialog opens, so it is serialized again
         ' even if the user cancels.
         qBox.serializeQboxProgramSampledata(IO.Path.Combine(debugDir, "programdata"))
-
-        Index = programID - 1
-        Dim header As zalmeno.signedSampleMetaData = Nothing
 
         Dim fileDialog As New OpenFileDialog
         fileDialog.DereferenceLinks = True
@@ -127,7 +122,6 @@ Public Class formMyBoxDebug
                 End Try
             Else
                 'weder faktory noch faktoree file
-                header = Nothing
                 ' Here dataByte stays Nothing, and so does a cancelled dialog. Both end in False,
                 ' and the caller then reports "not identical".
                 MsgBox(My.Resources.OpenQBoxFileInvalid, MsgBoxStyle.Exclamation)
@@ -263,7 +257,7 @@ Public Class formMyBoxDebug
     End Sub
 
     Private Sub ShowBoxInfo()
-        Dim count As Integer
+        Dim slot As Integer
         Dim info As String = "Box Status:" & vbCrLf
 
         info = info & "Name: " & qBox.Name.TrimEnd(Chr(0)) & vbCrLf
@@ -271,33 +265,33 @@ Public Class formMyBoxDebug
         Dim program As zalmeno.QBox.QBox30.qbox3program
 
         'Firmware version string
-        Dim fwversion As String = qBox.fwversion
-        If fwversion.Length > 0 Then
-            info = info & "Firmware Version: " + fwversion & vbCrLf
+        Dim line As String = qBox.fwversion
+        If line.Length > 0 Then
+            info = info & "Firmware Version: " + line & vbCrLf
         End If
 
-        fwversion = "Type: "
+        line = "Type: "
         ' Any other function type is shown with its ToString value after "<unbekannt>".
         Select Case qBox.functionType
             Case zalmeno.QBox.QBox30.QBoxFunctionType.enduser
-                fwversion += "Enduser Box (Happy Box)"
+                line += "Enduser Box (Happy Box)"
             Case zalmeno.QBox.QBox30.QBoxFunctionType.medical
-                fwversion += "Medical Box (ZalmenoBox 3)"
+                line += "Medical Box (ZalmenoBox 3)"
             Case zalmeno.QBox.QBox30.QBoxFunctionType.pollen
-                fwversion += "Pollenbox)"
+                line += "Pollenbox)"
             Case zalmeno.QBox.QBox30.QBoxFunctionType.testbox
-                fwversion += "ZalmenoBox T"
+                line += "ZalmenoBox T"
             Case Else
-                fwversion += "<unbekannt> (" + qBox.functionType.ToString() + ")"
+                line += "<unbekannt> (" + qBox.functionType.ToString() + ")"
         End Select
-        info = info & fwversion & vbCrLf
+        info = info & line & vbCrLf
 
         'programmplätze
-        fwversion = ""
+        line = ""
         info = info & "Programme:" & vbCrLf
-        For count = 1 To qBox.ProgramCount
-            program = qBox.data.program(count - 1)
-            info = info + "Programmplatz " + count.ToString() + ": "
+        For slot = 1 To qBox.ProgramCount
+            program = qBox.data.program(slot - 1)
+            info = info + "Programmplatz " + slot.ToString() + ": "
             If program.sampleCount > 0 Then
                 ' comment2 must hold at least 30 characters, because Substring(0, 30) throws on
                 ' anything shorter. Only the first 30 are shown.
@@ -322,7 +316,7 @@ Public Class formMyBoxDebug
         Dim debugText As String = ""
         Dim debugTextFileName As String
         Dim auth As New zalmeno.happy.ServiceClient.UserLogin
-        Dim countCat, countTherapy, countTh As Integer
+        Dim countCat, countTherapy As Integer
         Dim therapyData As zalmeno.happy.TherapyData
         Dim therapyList As zalmeno.happy.TherapyList
 
@@ -357,7 +351,7 @@ Public Class formMyBoxDebug
 
                 For countCat = 1 To catList.Count
                     cat = catList(countCat)
-                    If cat.Type = 0 Or cat.Type = 3 Then
+                    If cat.Type = zalmeno.happy.CategoryItem.CategoryTypes.complete Or cat.Type = zalmeno.happy.CategoryItem.CategoryTypes.recovery Then
                         therapyList = New zalmeno.happy.TherapyList(serviceclient.RequestTherapies("", cat.Number, cat.SortBy))
 
                         If Not therapyList Is Nothing Then
