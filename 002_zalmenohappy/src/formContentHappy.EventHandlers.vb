@@ -624,17 +624,17 @@ Partial Public Class formContentHappy
 
         Dim iScreen_Width As Integer
         Dim iScreen_Height As Integer
-        Dim iForm_Width As Integer
-        Dim iForm_Height As Integer
+        Dim iForm_Left As Integer
+        Dim iForm_Top As Integer
         Try
             iScreen_Width = Screen.PrimaryScreen.Bounds.Width
             iScreen_Height = Screen.PrimaryScreen.Bounds.Height
-            iForm_Width = iScreen_Width - Width
-            iForm_Height = iScreen_Height - Height
+            iForm_Left = iScreen_Width - Width
+            iForm_Top = iScreen_Height - Height
             ' Example: a screen 1920 wide and a form 800 wide give X = 560.
-            iForm_Width = CInt(iForm_Width / 2)
-            iForm_Height = CInt(iForm_Height / 2)
-            Location = New Point(iForm_Width, iForm_Height)
+            iForm_Left = CInt(iForm_Left / 2)
+            iForm_Top = CInt(iForm_Top / 2)
+            Location = New Point(iForm_Left, iForm_Top)
         Catch ex As Exception
 
         End Try

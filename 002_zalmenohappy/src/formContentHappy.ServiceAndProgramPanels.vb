@@ -691,7 +691,7 @@ Partial Public Class formContentHappy
     ''' </summary>
     ''' - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - 
     Private Sub CreateBoxProgramControls()
-        Dim pWidth As Integer = 0
+        Dim contentHeight As Integer = 0
         ' Each slot takes two entries, an 8-pixel spacer and the program panel. For example, 6
         ' slots need indices 0 to 11.
         Dim ControlList(0 To (cBoxPrograms.ProgramCount * 2) - 1) As Control
@@ -732,9 +732,9 @@ Partial Public Class formContentHappy
             ControlList(_controlIndex) = PanelBlank
             ControlList(_controlIndex + 1) = boxProgramPanel
             _controlIndex = _controlIndex + 2
-            ' pWidth sums the stacked heights. With 40-pixel panels, 6 slots give 6 × (40 + 8) =
-            ' 288.
-            pWidth = pWidth + boxProgramPanel.Height + PanelBlank.Height
+            ' contentHeight sums the stacked heights. With 40-pixel panels, 6 slots give
+            ' 6 × (40 + 8) = 288.
+            contentHeight = contentHeight + boxProgramPanel.Height + PanelBlank.Height
         Next index
 
         '** create a new qbox panel
@@ -774,11 +774,11 @@ Partial Public Class formContentHappy
         Me.panelBoxContent.Controls.Add(panelQbox)
 
         ' The content height is the larger of the stacked panels and the box image.
-        If panelQbox.Height > pWidth Then
-            pWidth = panelQbox.Height
+        If panelQbox.Height > contentHeight Then
+            contentHeight = panelQbox.Height
         End If
 
-        Me.panelBoxContent.Height = pWidth
+        Me.panelBoxContent.Height = contentHeight
         Me.panelBoxContent.ResumeLayout()
         Me.ResumeLayout()
 
@@ -985,12 +985,12 @@ Partial Public Class formContentHappy
     End Sub
 
     Private Sub PanelProgram_linkDeleteClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        Dim boxprgrammPanel As PanelProgram = CType(sender, PanelProgram)
+        Dim boxProgramPanel As PanelProgram = CType(sender, PanelProgram)
 
-        If Not (boxprgrammPanel Is Nothing) Then
+        If Not (boxProgramPanel Is Nothing) Then
             ' The slot is selected first, so the changes show on the highlighted panel.
             panelProgram_ProgramSelected(sender, Nothing)
-            With cBoxPrograms.ProgramList(boxprgrammPanel.ProgramNumber.ToString)
+            With cBoxPrograms.ProgramList(boxProgramPanel.ProgramNumber.ToString)
                 .UpdateTherapy = Nothing
                 .ProgramComment1 = ""
                 .ProgramComment2 = ""
@@ -1012,11 +1012,11 @@ Partial Public Class formContentHappy
     ''' </summary>
     ''' - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - 
     Private Sub panelProgram_linkResetClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        Dim boxprgrammPanel As PanelProgram = CType(sender, PanelProgram)
+        Dim boxProgramPanel As PanelProgram = CType(sender, PanelProgram)
 
-        If Not (boxprgrammPanel Is Nothing) Then
+        If Not (boxProgramPanel Is Nothing) Then
             panelProgram_ProgramSelected(sender, Nothing)
-            With cBoxPrograms.ProgramList(boxprgrammPanel.ProgramNumber.ToString)
+            With cBoxPrograms.ProgramList(boxProgramPanel.ProgramNumber.ToString)
                 .UpdateTherapy = Nothing
                 ' Restores the comments read from the box and drops any pending therapy.
                 .ProgramComment1 = .ExistingComment1
@@ -1027,24 +1027,24 @@ Partial Public Class formContentHappy
     End Sub
 
     Private Sub panelProgram_ProgramSelected(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim boxprgrammPanel As PanelProgram = CType(sender, PanelProgram)
+        Dim boxProgramPanel As PanelProgram = CType(sender, PanelProgram)
 
-        If Not (boxprgrammPanel Is Nothing) Then
+        If Not (boxProgramPanel Is Nothing) Then
             Dim panelQbox As PanelImageQBox = CType(Me.BoxProgramControls("panelQBox"), PanelImageQBox)
 
             '** set panel program element in focus
-            If panelQbox.SelectedProgramNumber <> boxprgrammPanel.ProgramNumber Then
-                panelQbox.SelectedProgramNumber = boxprgrammPanel.ProgramNumber
+            If panelQbox.SelectedProgramNumber <> boxProgramPanel.ProgramNumber Then
+                panelQbox.SelectedProgramNumber = boxProgramPanel.ProgramNumber
             End If
         End If
     End Sub
 
     Private Sub panelProgram_TherapyItemDrop(ByVal sender As Object, ByVal item As ListViewItem)
-        Dim boxprgrammPanel As PanelProgram = CType(sender, PanelProgram)
+        Dim boxProgramPanel As PanelProgram = CType(sender, PanelProgram)
 
-        If Not boxprgrammPanel Is Nothing Then
+        If Not boxProgramPanel Is Nothing Then
             Dim pgm As ProgramItem
-            pgm = Me.cBoxPrograms.ProgramList(CType(sender, PanelProgram).ProgramNumber.ToString)
+            pgm = Me.cBoxPrograms.ProgramList(boxProgramPanel.ProgramNumber.ToString)
 
             If Not pgm Is Nothing And Not item Is Nothing And Not Me.cTherapies Is Nothing Then
                 Dim DropTherapy As TherapyItem
