@@ -672,7 +672,7 @@ Partial Public Class formContentHappy
 
     End Function
 
-    Private Sub linkHelpHappySite_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles linkZalmenoHappySite.LinkClicked
+    Private Sub linkZalmenoHappySite_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles linkZalmenoHappySite.LinkClicked
 
         Try
             Process.Start(My.Resources.string108_UrlHappySite)

@@ -290,7 +290,7 @@ Partial Public Class formContentHappy
 		End If
 	End Sub
 
-	Private Sub formContentHapppy_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+	Private Sub formContentHappy_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 		Try
 			' Save is the last step in the Try. An exception in any earlier line shows a message
 			' and no setting from this session is saved.

@@ -377,7 +377,7 @@ Partial Public Class formContentHappy
         Next _index
 
         '** force layout
-        UpdateProgamPanels(False)
+        UpdateProgramPanels(False)
     End Sub
 
     ''' ---------------------------------------------------------------------------------
@@ -712,7 +712,7 @@ Partial Public Class formContentHappy
             End If
 
             ' This name must match the "panelProgram" & ProgramNumber lookup in
-            ' UpdateProgamPanels.
+            ' UpdateProgramPanels.
             boxProgramPanel.Name = "panelProgram" & Me.cBoxPrograms.ProgramList(index.ToString).ProgramNumber
             boxProgramPanel.Dock = DockStyle.Top
 
@@ -797,7 +797,7 @@ Partial Public Class formContentHappy
     '''       AfterColorChanged - change from deactivated to activated
     ''' </summary>
     ''' - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - 
-    Private Sub UpdateProgamPanels(ByVal EnabledOnly As Boolean)
+    Private Sub UpdateProgramPanels(ByVal EnabledOnly As Boolean)
         Dim index As Integer
         ' -1 means no slot is selected. Program numbers start at 1, so no slot matches.
         Dim selectedIndex As Integer = -1
@@ -819,13 +819,13 @@ Partial Public Class formContentHappy
                     If Me.cBoxPrograms.ProgramList(index.ToString).ProgramEnabled = True Then
                         '** enabled program - has a play button at the box image
                         If selectedIndex = index Then
-                            UpdateProgamPanels(_programitem, True)
+                            UpdateProgramPanels(_programitem, True)
                         Else
-                            UpdateProgamPanels(_programitem, False)
+                            UpdateProgramPanels(_programitem, False)
                         End If
                     ElseIf Not EnabledOnly Then
                         '** update disabled programs only if not restricted to enabled ones
-                        UpdateProgamPanels(_programitem, False)
+                        UpdateProgramPanels(_programitem, False)
                     End If
                 End If
             Next index
@@ -846,7 +846,7 @@ Partial Public Class formContentHappy
     ''' <param name="pItem">The boxProgram with additional settings</param>
     ''' <param name="selected">specifies if the auctual program should be enabled</param>
     ''' - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - 
-    Private Sub UpdateProgamPanels(ByVal pItem As ProgramItem, ByVal selected As Boolean)
+    Private Sub UpdateProgramPanels(ByVal pItem As ProgramItem, ByVal selected As Boolean)
         If Not (pItem Is Nothing) Then
             Dim programPanel As PanelProgram
             ' A slot whose panel is not found under this name is skipped.
@@ -959,7 +959,7 @@ Partial Public Class formContentHappy
                 End If
 
                 '** new Events triggered by usercontrols
-                UpdateProgamPanels(pItem, selected)
+                UpdateProgramPanels(pItem, selected)
             End If
 
             ControlEnable()
@@ -980,7 +980,7 @@ Partial Public Class formContentHappy
                 End If
             End If
 
-            UpdateProgamPanels(True)
+            UpdateProgramPanels(True)
         End If
     End Sub
 
