@@ -17,9 +17,9 @@ Partial Public Class formContentHappy
         Private _selected As ProgramItem = Nothing
 
         Public Enum SupportedBoxTypes As Byte
-            unknown = CInt(0)
-            medical = CInt(1)
-            enduser = CInt(2)
+            unknown = 0
+            medical = 1
+            enduser = 2
         End Enum
         Public Event SelectedProgramChanged(ByVal sender As Object, ByVal pItem As ProgramItem)
         Public Event ProgramUpdateStatusChanged(ByVal sender As Object, ByVal pItem As ProgramItem)
@@ -250,13 +250,13 @@ Partial Public Class formContentHappy
 
 #Region "state and events"
         Public Enum CurrentProgramStatus
-            empty = CInt(0)
-            used = CInt(1)
+            empty = 0
+            used = 1
         End Enum
         Public Enum UpdateProgramStatus
-            keep = CInt(0)
-            update = CInt(1)
-            delete = CInt(2)
+            keep = 0
+            update = 1
+            delete = 2
         End Enum
         Public Event UpdateStatusChanged(ByVal sender As Object)
         ''' <summary>

@@ -195,7 +195,6 @@ Partial Public Class formContentHappy
             ' A drag starts only once the pointer leaves the rectangle stored at mouse down.
             ' MouseUp resets it to Empty, which stops further drags.
             If _dragBoxFromMouseDown <> Rectangle.Empty And Not _dragBoxFromMouseDown.Contains(e.X, e.Y) Then
-                Dim dropEffect As DragDropEffects
                 Try
                     If lvwTherapies.SelectedIndices.Count > 0 And Not _ItemUnderMouseToDrag Is Nothing Then
                         ' The selection is moved to the dragged item so that the selected row
@@ -205,7 +204,7 @@ Partial Public Class formContentHappy
                             lvwTherapies.SelectedIndices.Add(_ItemUnderMouseToDrag.Index)
                         End If
                     End If
-                    dropEffect = lvwTherapies.DoDragDrop(_ItemUnderMouseToDrag, DragDropEffects.Copy)
+                    lvwTherapies.DoDragDrop(_ItemUnderMouseToDrag, DragDropEffects.Copy)
                 Catch ex As Exception
 
                 End Try

@@ -81,7 +81,7 @@ Partial Public Class formContentHappy
             Me.linkReset.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
             Me.linkReset.Text = "rücksetzen"
             Me.linkReset.DisabledLinkColor = System.Drawing.Color.Gray
-            Me.linkReset.ForeColor = System.Drawing.Color.FromArgb(CType(CType(201, Byte), Integer), CType(CType(53, Byte), Integer), CType(CType(109, Byte), Integer))
+            Me.linkReset.ForeColor = System.Drawing.Color.FromArgb(201, 53, 109)
             ' LinkColor copies ForeColor, so this line must stay after the ForeColor assignment.
             Me.linkReset.LinkColor = linkReset.ForeColor
             Me.linkReset.ActiveLinkColor = System.Drawing.Color.Black
@@ -98,7 +98,7 @@ Partial Public Class formContentHappy
             Me.linkDelete.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
             Me.linkDelete.Text = "löschen"
             Me.linkDelete.DisabledLinkColor = System.Drawing.Color.Gray
-            Me.linkDelete.ForeColor = System.Drawing.Color.FromArgb(CType(CType(201, Byte), Integer), CType(CType(53, Byte), Integer), CType(CType(109, Byte), Integer))
+            Me.linkDelete.ForeColor = System.Drawing.Color.FromArgb(201, 53, 109)
             Me.linkDelete.LinkColor = linkDelete.ForeColor
             Me.linkDelete.ActiveLinkColor = System.Drawing.Color.Black
             Me.linkDelete.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
@@ -120,7 +120,7 @@ Partial Public Class formContentHappy
             Me.linkProgramName.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
             Me.linkProgramName.Text = My.Resources.Resources.ProgramText
             Me.linkProgramName.DisabledLinkColor = System.Drawing.Color.Gray
-            Me.linkProgramName.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(180, Byte), Integer), CType(CType(239, Byte), Integer))
+            Me.linkProgramName.ForeColor = System.Drawing.Color.FromArgb(0, 180, 239)
             Me.linkProgramName.LinkColor = linkProgramName.ForeColor
             Me.linkProgramName.ActiveLinkColor = System.Drawing.Color.Black
             Me.linkProgramName.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline

@@ -529,7 +529,7 @@ Partial Public Class formContentHappy
         If Not lv_Categories Is Nothing Then
             '** create custom Default Categorie
             '   first check on known DefaultCategory
-            cat = CType(lv_Categories.DefaultCategory, CategoryItem)
+            cat = lv_Categories.DefaultCategory
 
             ' Without a default category, no nodes are created at all, not even for the other
             ' categories.
@@ -544,7 +544,7 @@ Partial Public Class formContentHappy
             If Not parentNode Is Nothing Then
                 '** add the Categories
                 For _index = 1 To lv_Categories.Count
-                    cat = CType(lv_Categories(_index), CategoryItem)
+                    cat = lv_Categories(_index)
                     ' The default category is the root and is skipped among the children. Names
                     ' starting with "#" are hidden.
                     If cat.Type <> CategoryItem.CategoryTypes.complete And Not cat.Name.StartsWith("#") Then
@@ -582,13 +582,9 @@ Partial Public Class formContentHappy
     ''' </summary>
     ''' ---------------------------------------------------------------------------------
     Private Sub TherapyContextMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-        Dim CurrentlySelectedItems As ListView.SelectedListViewItemCollection
-
-        CurrentlySelectedItems = Me.lvwTherapies.SelectedItems
-
         ' The therapy menu opens only when a row is selected, and its handlers read
         ' SelectedItems(0).
-        If (CurrentlySelectedItems.Count > 0) Then
+        If (Me.lvwTherapies.SelectedItems.Count > 0) Then
             e.Cancel = False
         Else
             e.Cancel = True
