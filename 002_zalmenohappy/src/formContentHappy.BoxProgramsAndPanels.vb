@@ -701,13 +701,13 @@ Partial Public Class formContentHappy
 
 #Region "private functions"
         Private Sub lnkProgram_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-            Dim lnkProgramTemp As LinkLabel = sender
+            Dim clickedLink As LinkLabel = sender
             Dim i As Integer = -1
 
             ' The clicked link is found by reference, and its index is also the index of the
             ' matching radio.
             For j As Integer = LBound(lnkProgram) To UBound(lnkProgram)
-                If lnkProgram(j) Is lnkProgramTemp Then
+                If lnkProgram(j) Is clickedLink Then
                     i = j
                     Exit For
                 End If
@@ -720,12 +720,12 @@ Partial Public Class formContentHappy
             End If
         End Sub
         Private Sub optProgram_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-            Dim optProgramTemp As RadioButton = sender
+            Dim changedOption As RadioButton = sender
             Dim i As Integer = -1
 
-            If optProgramTemp.Checked Then
+            If changedOption.Checked Then
                 For j As Integer = LBound(optProgram) To UBound(optProgram)
-                    If optProgram(j) Is optProgramTemp Then
+                    If optProgram(j) Is changedOption Then
                         i = j
                         Exit For
                     End If

@@ -381,9 +381,9 @@ Partial Public Class formContentHappy
                 If Not cUserLogin.ValidLogin Then
                     For i As Integer = 1 To cBoxPrograms.ProgramCount
                         If cBoxPrograms.ProgramList(i.ToString).UpdateStatus = ProgramItem.UpdateProgramStatus.update Then
-                            Dim ProgrammItem As ProgramItem = cBoxPrograms.ProgramList(i.ToString)
-                            If Not ProgrammItem.UpdateTherapy Is Nothing Then
-                                If ProgrammItem.UpdateTherapy.License = TherapyItem.LicenseType.obligatory Then
+                            Dim pItem As ProgramItem = cBoxPrograms.ProgramList(i.ToString)
+                            If Not pItem.UpdateTherapy Is Nothing Then
+                                If pItem.UpdateTherapy.License = TherapyItem.LicenseType.obligatory Then
                                     msgHandler.ShowMessage(MessageManager.MessageCode.msgError2006, , , , 100)
                                     RequestError = True
                                     logger.Debug("Cancel box update: valid login required")
