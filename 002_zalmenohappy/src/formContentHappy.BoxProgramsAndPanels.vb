@@ -654,7 +654,7 @@ Partial Public Class formContentHappy
         Public Delegate Sub ProgramSelectionChangedEventHandler(ByVal sender As Object, ByVal e As EventArgs)
         Public Property SelectedProgramNumber() As Integer
             Get
-                ' _selectedProgramIndex starts at 0, so this reports 1 before anything is
+                ' _selectedProgramIndex starts at -1, so this reports 0 before anything is
                 ' selected.
                 Return _selectedProgramIndex + 1
             End Get
