@@ -36,7 +36,7 @@ Partial Public Class formContentHappy
 			For _idx As Integer = 0 To UBound(availPros)
 				availPros(_idx) = New ProgramItem(_idx + 1)
 
-				If Main.qBox.functionType = QBoxFunctionType.Enduser Then
+				If Main.qBox.functionType = QBoxFunctionType.enduser Then
 					'Programs 1-3 are hidden in Happy
 					If availPros(_idx).ProgramNumber <= 3 Then
 						availPros(_idx).ProgramEnabled = False
@@ -51,14 +51,14 @@ Partial Public Class formContentHappy
 			cBoxPrograms = New BoxPrograms(availPros)
 			With cBoxPrograms
 				Select Case Main.qBox.functionType
-					Case QBoxFunctionType.Enduser
-						.BoxType = BoxPrograms.SupportedBoxTypes.ENDUSER
+					Case QBoxFunctionType.enduser
+						.BoxType = BoxPrograms.SupportedBoxTypes.enduser
 						_boxIconKey = "BoxHappy.ico"
 					Case QBoxFunctionType.medical
-						.BoxType = BoxPrograms.SupportedBoxTypes.MEDICAL
+						.BoxType = BoxPrograms.SupportedBoxTypes.medical
 						_boxIconKey = "Box3.ico"
 					Case Else
-						.BoxType = BoxPrograms.SupportedBoxTypes.UNKNOWN
+						.BoxType = BoxPrograms.SupportedBoxTypes.unknown
 				End Select
 
 				' Handlers are attached before the default program is selected, so a change event
@@ -225,7 +225,7 @@ Partial Public Class formContentHappy
 
 		If Me.IsHandleCreated Then
 			If Main.qBox IsNot Nothing And cBoxPrograms IsNot Nothing And Main.qhappyClient IsNot Nothing Then
-				If Me.cBoxPrograms.BoxType = formContentHappy.BoxPrograms.SupportedBoxTypes.ENDUSER Then
+				If Me.cBoxPrograms.BoxType = formContentHappy.BoxPrograms.SupportedBoxTypes.enduser Then
 					Me.lblZalmenoBox.Text = My.Resources.ZalmenoBoxHappy
 				Else
 					Me.lblZalmenoBox.Text = My.Resources.ZalmenoBox3
