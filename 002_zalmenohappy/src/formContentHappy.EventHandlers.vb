@@ -603,12 +603,12 @@ Partial Public Class formContentHappy
             fwversion = ""
 
             msgTxt += "Programme:" & vbCrLf
-            Dim pstate As ProgramItem
+            Dim pItem As ProgramItem
             For i As Integer = 1 To cBoxPrograms.ProgramCount
                 msgTxt += "Programmplatz " & i.ToString & ": "
-                pstate = cBoxPrograms.ProgramList(i.ToString)
-                If pstate.CurrentStatus = ProgramItem.CurrentProgramStatus.used Then
-                    msgTxt += pstate.ExistingComment1 + " [" + pstate.ExistingComment2 + "]" & vbCrLf
+                pItem = cBoxPrograms.ProgramList(i.ToString)
+                If pItem.CurrentStatus = ProgramItem.CurrentProgramStatus.used Then
+                    msgTxt += pItem.ExistingComment1 + " [" + pItem.ExistingComment2 + "]" & vbCrLf
                 Else
                     msgTxt += "<leer>" & vbCrLf
                 End If

@@ -200,22 +200,22 @@ Partial Public Class formContentHappy
         ' Returns False when no categories are loaded, there is no recovery category, or it has no
         ' therapies. The menu handler then shows msgError2023.
         If Not cCategories Is Nothing AndAlso Not cCategories.RecoveryCategory Is Nothing Then
-            ' This local shadows the form field, so loading recovery programs leaves the browsed
-            ' therapy list untouched.
-            Dim cTherapies As New TherapyList(Main.qhappyClient.RequestTherapies("", cCategories.RecoveryCategory.Number, CategoryItem.SortByOrder.defined))
-            If Not cTherapies Is Nothing Then
+            ' A list of its own, so loading recovery programs leaves the browsed therapy list
+            ' (cTherapies) untouched.
+            Dim recoveryTherapies As New TherapyList(Main.qhappyClient.RequestTherapies("", cCategories.RecoveryCategory.Number, CategoryItem.SortByOrder.defined))
+            If Not recoveryTherapies Is Nothing Then
                 Dim Index As Integer
 
                 ' Both the therapies and the slots are 1-based, and therapy n goes into slot n.
                 ' Therapies beyond ProgramCount are dropped, e.g. 7 recovery therapies on a 5-slot
                 ' box fill slots 1 to 5.
-                For Index = 1 To cTherapies.Count
+                For Index = 1 To recoveryTherapies.Count
                     If Index > Me.cBoxPrograms.ProgramCount Then Exit For
                     With cBoxPrograms.ProgramList(Index.ToString)
-                        .UpdateTherapy = cTherapies(Index)
+                        .UpdateTherapy = recoveryTherapies(Index)
                         ' "*" is appended to the name, so a recovery assignment shows as "Name*"
                         ' while a manual one shows the plain name.
-                        .ProgramComment1 = cTherapies(Index).Name & "*"
+                        .ProgramComment1 = recoveryTherapies(Index).Name & "*"
                         .ProgramComment2 = ""
                         ' Slots are overwritten here without the licence and memory checks used
                         ' for manual assignment.
@@ -223,7 +223,7 @@ Partial Public Class formContentHappy
                     End With
                 Next Index
 
-                If cTherapies.Count > 0 Then Return True
+                If recoveryTherapies.Count > 0 Then Return True
             End If
         End If
         Return False
@@ -235,9 +235,8 @@ Partial Public Class formContentHappy
     ''' </summary>
     ''' ---------------------------------------------------------------------------------
     Private Function LoginRequired() As Boolean
-        ' This local shadows Me.cTherapies. It stays Nothing until a usable selection or the
-        ' fallback request fills it.
-        Dim cTherapies As TherapyList
+        ' This list stays Nothing until a usable selection or the fallback request fills it.
+        Dim lv_Therapies As TherapyList
 
         If Not cCategories Is Nothing Then
             '** Selected Therapies
@@ -245,25 +244,25 @@ Partial Public Class formContentHappy
                 ' The loaded list is reused only when the default category is selected. Any other
                 ' selection may hold just part of the therapies.
                 If cCategories.Selected.Type = CategoryItem.CategoryTypes.complete And Not Me.cTherapies Is Nothing Then
-                    cTherapies = Me.cTherapies
+                    lv_Therapies = Me.cTherapies
                 End If
             End If
 
             '** all Therapies as fallback when no selection happened
-            If cTherapies Is Nothing Then
+            If lv_Therapies Is Nothing Then
                 If Not cCategories.DefaultCategory Is Nothing Then
-                    cTherapies = New TherapyList(Main.qhappyClient.RequestTherapies("", cCategories.DefaultCategory.Number, CategoryItem.SortByOrder.alphabetical))
+                    lv_Therapies = New TherapyList(Main.qhappyClient.RequestTherapies("", cCategories.DefaultCategory.Number, CategoryItem.SortByOrder.alphabetical))
                 End If
             End If
         End If
 
 
         '** Check if at least one Therapy has a obligatory license
-        If Not cTherapies Is Nothing Then
+        If Not lv_Therapies Is Nothing Then
             ' Returns at the first obligatory licence. A missing or empty list means no login is
             ' required.
-            For _index As Integer = 1 To cTherapies.Count
-                If cTherapies(_index).License = TherapyItem.LicenseType.obligatory Then
+            For _index As Integer = 1 To lv_Therapies.Count
+                If lv_Therapies(_index).License = TherapyItem.LicenseType.obligatory Then
                     Return True
                 End If
             Next
