@@ -684,7 +684,7 @@ Partial Public Class formContentHappy
 
     Private Sub formContentHappy_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
 
-        Dim ActProgramm As Integer = 0
+        Dim programNumber As Integer = 0
 
         ' Only the exact TextBox type is excluded, so typing into a text box is not treated as
         ' slot selection.
@@ -693,18 +693,18 @@ Partial Public Class formContentHappy
             ' The keys 1 to 5 and the lowercase letters a to e select slots 1 to 5.
             Select Case e.KeyChar
                 Case Chr(49), Chr(97)
-                    ActProgramm = 1
+                    programNumber = 1
                 Case Chr(50), Chr(98)
-                    ActProgramm = 2
+                    programNumber = 2
                 Case Chr(51), Chr(99)
-                    ActProgramm = 3
+                    programNumber = 3
                 Case Chr(52), Chr(100)
-                    ActProgramm = 4
+                    programNumber = 4
                 Case Chr(53), Chr(101)
-                    ActProgramm = 5
+                    programNumber = 5
             End Select
-            If ActProgramm > 0 Then
-                cBoxPrograms.SelectProgram(ActProgramm)
+            If programNumber > 0 Then
+                cBoxPrograms.SelectProgram(programNumber)
                 e.Handled = True
             End If
         End If
