@@ -200,22 +200,22 @@ Partial Public Class formContentHappy
         ' Returns False when no categories are loaded, there is no recovery category, or it has no
         ' therapies. The menu handler then shows msgError2023.
         If Not cCategories Is Nothing AndAlso Not cCategories.RecoveryCategory Is Nothing Then
-            ' This local shadows the form field, so loading recovery programs leaves the browsed
-            ' therapy list untouched.
-            Dim cTherapies As New TherapyList(Main.qhappyClient.RequestTherapies("", cCategories.RecoveryCategory.Number, CategoryItem.SortByOrder.defined))
-            If Not cTherapies Is Nothing Then
+            ' A list of its own, so loading recovery programs leaves the browsed therapy list
+            ' (cTherapies) untouched.
+            Dim recoveryTherapies As New TherapyList(Main.qhappyClient.RequestTherapies("", cCategories.RecoveryCategory.Number, CategoryItem.SortByOrder.defined))
+            If Not recoveryTherapies Is Nothing Then
                 Dim Index As Integer
 
                 ' Both the therapies and the slots are 1-based, and therapy n goes into slot n.
                 ' Therapies beyond ProgramCount are dropped, e.g. 7 recovery therapies on a 5-slot
                 ' box fill slots 1 to 5.
-                For Index = 1 To cTherapies.Count
+                For Index = 1 To recoveryTherapies.Count
                     If Index > Me.cBoxPrograms.ProgramCount Then Exit For
                     With cBoxPrograms.ProgramList(Index.ToString)
-                        .UpdateTherapy = cTherapies(Index)
+                        .UpdateTherapy = recoveryTherapies(Index)
                         ' "*" is appended to the name, so a recovery assignment shows as "Name*"
                         ' while a manual one shows the plain name.
-                        .ProgramComment1 = cTherapies(Index).Name & "*"
+                        .ProgramComment1 = recoveryTherapies(Index).Name & "*"
                         .ProgramComment2 = ""
                         ' Slots are overwritten here without the licence and memory checks used
                         ' for manual assignment.
@@ -223,7 +223,7 @@ Partial Public Class formContentHappy
                     End With
                 Next Index
 
-                If cTherapies.Count > 0 Then Return True
+                If recoveryTherapies.Count > 0 Then Return True
             End If
         End If
         Return False
@@ -235,9 +235,8 @@ Partial Public Class formContentHappy
     ''' </summary>
     ''' ---------------------------------------------------------------------------------
     Private Function LoginRequired() As Boolean
-        ' This local shadows Me.cTherapies. It stays Nothing until a usable selection or the
-        ' fallback request fills it.
-        Dim cTherapies As TherapyList
+        ' This list stays Nothing until a usable selection or the fallback request fills it.
+        Dim lv_Therapies As TherapyList
 
         If Not cCategories Is Nothing Then
             '** Selected Therapies
@@ -245,25 +244,25 @@ Partial Public Class formContentHappy
                 ' The loaded list is reused only when the default category is selected. Any other
                 ' selection may hold just part of the therapies.
                 If cCategories.Selected.Type = CategoryItem.CategoryTypes.complete And Not Me.cTherapies Is Nothing Then
-                    cTherapies = Me.cTherapies
+                    lv_Therapies = Me.cTherapies
                 End If
             End If
 
             '** all Therapies as fallback when no selection happened
-            If cTherapies Is Nothing Then
+            If lv_Therapies Is Nothing Then
                 If Not cCategories.DefaultCategory Is Nothing Then
-                    cTherapies = New TherapyList(Main.qhappyClient.RequestTherapies("", cCategories.DefaultCategory.Number, CategoryItem.SortByOrder.alphabetical))
+                    lv_Therapies = New TherapyList(Main.qhappyClient.RequestTherapies("", cCategories.DefaultCategory.Number, CategoryItem.SortByOrder.alphabetical))
                 End If
             End If
         End If
 
 
         '** Check if at least one Therapy has a obligatory license
-        If Not cTherapies Is Nothing Then
+        If Not lv_Therapies Is Nothing Then
             ' Returns at the first obligatory licence. A missing or empty list means no login is
             ' required.
-            For _index As Integer = 1 To cTherapies.Count
-                If cTherapies(_index).License = TherapyItem.LicenseType.obligatory Then
+            For _index As Integer = 1 To lv_Therapies.Count
+                If lv_Therapies(_index).License = TherapyItem.LicenseType.obligatory Then
                     Return True
                 End If
             Next
@@ -377,7 +376,7 @@ Partial Public Class formContentHappy
         Next _index
 
         '** force layout
-        UpdateProgamPanels(False)
+        UpdateProgramPanels(False)
     End Sub
 
     ''' ---------------------------------------------------------------------------------
@@ -529,7 +528,7 @@ Partial Public Class formContentHappy
         If Not lv_Categories Is Nothing Then
             '** create custom Default Categorie
             '   first check on known DefaultCategory
-            cat = CType(lv_Categories.DefaultCategory, CategoryItem)
+            cat = lv_Categories.DefaultCategory
 
             ' Without a default category, no nodes are created at all, not even for the other
             ' categories.
@@ -544,7 +543,7 @@ Partial Public Class formContentHappy
             If Not parentNode Is Nothing Then
                 '** add the Categories
                 For _index = 1 To lv_Categories.Count
-                    cat = CType(lv_Categories(_index), CategoryItem)
+                    cat = lv_Categories(_index)
                     ' The default category is the root and is skipped among the children. Names
                     ' starting with "#" are hidden.
                     If cat.Type <> CategoryItem.CategoryTypes.complete And Not cat.Name.StartsWith("#") Then
@@ -582,13 +581,9 @@ Partial Public Class formContentHappy
     ''' </summary>
     ''' ---------------------------------------------------------------------------------
     Private Sub TherapyContextMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-        Dim CurrentlySelectedItems As ListView.SelectedListViewItemCollection
-
-        CurrentlySelectedItems = Me.lvwTherapies.SelectedItems
-
         ' The therapy menu opens only when a row is selected, and its handlers read
         ' SelectedItems(0).
-        If (CurrentlySelectedItems.Count > 0) Then
+        If (Me.lvwTherapies.SelectedItems.Count > 0) Then
             e.Cancel = False
         Else
             e.Cancel = True
@@ -691,7 +686,7 @@ Partial Public Class formContentHappy
     ''' </summary>
     ''' - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - 
     Private Sub CreateBoxProgramControls()
-        Dim pWidth As Integer = 0
+        Dim contentHeight As Integer = 0
         ' Each slot takes two entries, an 8-pixel spacer and the program panel. For example, 6
         ' slots need indices 0 to 11.
         Dim ControlList(0 To (cBoxPrograms.ProgramCount * 2) - 1) As Control
@@ -712,7 +707,7 @@ Partial Public Class formContentHappy
             End If
 
             ' This name must match the "panelProgram" & ProgramNumber lookup in
-            ' UpdateProgamPanels.
+            ' UpdateProgramPanels.
             boxProgramPanel.Name = "panelProgram" & Me.cBoxPrograms.ProgramList(index.ToString).ProgramNumber
             boxProgramPanel.Dock = DockStyle.Top
 
@@ -732,9 +727,9 @@ Partial Public Class formContentHappy
             ControlList(_controlIndex) = PanelBlank
             ControlList(_controlIndex + 1) = boxProgramPanel
             _controlIndex = _controlIndex + 2
-            ' pWidth sums the stacked heights. With 40-pixel panels, 6 slots give 6 × (40 + 8) =
-            ' 288.
-            pWidth = pWidth + boxProgramPanel.Height + PanelBlank.Height
+            ' contentHeight sums the stacked heights. With 40-pixel panels, 6 slots give
+            ' 6 × (40 + 8) = 288.
+            contentHeight = contentHeight + boxProgramPanel.Height + PanelBlank.Height
         Next index
 
         '** create a new qbox panel
@@ -774,11 +769,11 @@ Partial Public Class formContentHappy
         Me.panelBoxContent.Controls.Add(panelQbox)
 
         ' The content height is the larger of the stacked panels and the box image.
-        If panelQbox.Height > pWidth Then
-            pWidth = panelQbox.Height
+        If panelQbox.Height > contentHeight Then
+            contentHeight = panelQbox.Height
         End If
 
-        Me.panelBoxContent.Height = pWidth
+        Me.panelBoxContent.Height = contentHeight
         Me.panelBoxContent.ResumeLayout()
         Me.ResumeLayout()
 
@@ -797,7 +792,7 @@ Partial Public Class formContentHappy
     '''       AfterColorChanged - change from deactivated to activated
     ''' </summary>
     ''' - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - 
-    Private Sub UpdateProgamPanels(ByVal EnabledOnly As Boolean)
+    Private Sub UpdateProgramPanels(ByVal EnabledOnly As Boolean)
         Dim index As Integer
         ' -1 means no slot is selected. Program numbers start at 1, so no slot matches.
         Dim selectedIndex As Integer = -1
@@ -819,13 +814,13 @@ Partial Public Class formContentHappy
                     If Me.cBoxPrograms.ProgramList(index.ToString).ProgramEnabled = True Then
                         '** enabled program - has a play button at the box image
                         If selectedIndex = index Then
-                            UpdateProgamPanels(_programitem, True)
+                            UpdateProgramPanels(_programitem, True)
                         Else
-                            UpdateProgamPanels(_programitem, False)
+                            UpdateProgramPanels(_programitem, False)
                         End If
                     ElseIf Not EnabledOnly Then
                         '** update disabled programs only if not restricted to enabled ones
-                        UpdateProgamPanels(_programitem, False)
+                        UpdateProgramPanels(_programitem, False)
                     End If
                 End If
             Next index
@@ -846,7 +841,7 @@ Partial Public Class formContentHappy
     ''' <param name="pItem">The boxProgram with additional settings</param>
     ''' <param name="selected">specifies if the auctual program should be enabled</param>
     ''' - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - 
-    Private Sub UpdateProgamPanels(ByVal pItem As ProgramItem, ByVal selected As Boolean)
+    Private Sub UpdateProgramPanels(ByVal pItem As ProgramItem, ByVal selected As Boolean)
         If Not (pItem Is Nothing) Then
             Dim programPanel As PanelProgram
             ' A slot whose panel is not found under this name is skipped.
@@ -959,7 +954,7 @@ Partial Public Class formContentHappy
                 End If
 
                 '** new Events triggered by usercontrols
-                UpdateProgamPanels(pItem, selected)
+                UpdateProgramPanels(pItem, selected)
             End If
 
             ControlEnable()
@@ -980,17 +975,17 @@ Partial Public Class formContentHappy
                 End If
             End If
 
-            UpdateProgamPanels(True)
+            UpdateProgramPanels(True)
         End If
     End Sub
 
     Private Sub PanelProgram_linkDeleteClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        Dim boxprgrammPanel As PanelProgram = CType(sender, PanelProgram)
+        Dim boxProgramPanel As PanelProgram = CType(sender, PanelProgram)
 
-        If Not (boxprgrammPanel Is Nothing) Then
+        If Not (boxProgramPanel Is Nothing) Then
             ' The slot is selected first, so the changes show on the highlighted panel.
             panelProgram_ProgramSelected(sender, Nothing)
-            With cBoxPrograms.ProgramList(boxprgrammPanel.ProgramNumber.ToString)
+            With cBoxPrograms.ProgramList(boxProgramPanel.ProgramNumber.ToString)
                 .UpdateTherapy = Nothing
                 .ProgramComment1 = ""
                 .ProgramComment2 = ""
@@ -1012,11 +1007,11 @@ Partial Public Class formContentHappy
     ''' </summary>
     ''' - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - 
     Private Sub panelProgram_linkResetClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        Dim boxprgrammPanel As PanelProgram = CType(sender, PanelProgram)
+        Dim boxProgramPanel As PanelProgram = CType(sender, PanelProgram)
 
-        If Not (boxprgrammPanel Is Nothing) Then
+        If Not (boxProgramPanel Is Nothing) Then
             panelProgram_ProgramSelected(sender, Nothing)
-            With cBoxPrograms.ProgramList(boxprgrammPanel.ProgramNumber.ToString)
+            With cBoxPrograms.ProgramList(boxProgramPanel.ProgramNumber.ToString)
                 .UpdateTherapy = Nothing
                 ' Restores the comments read from the box and drops any pending therapy.
                 .ProgramComment1 = .ExistingComment1
@@ -1027,24 +1022,24 @@ Partial Public Class formContentHappy
     End Sub
 
     Private Sub panelProgram_ProgramSelected(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim boxprgrammPanel As PanelProgram = CType(sender, PanelProgram)
+        Dim boxProgramPanel As PanelProgram = CType(sender, PanelProgram)
 
-        If Not (boxprgrammPanel Is Nothing) Then
+        If Not (boxProgramPanel Is Nothing) Then
             Dim panelQbox As PanelImageQBox = CType(Me.BoxProgramControls("panelQBox"), PanelImageQBox)
 
             '** set panel program element in focus
-            If panelQbox.SelectedProgramNumber <> boxprgrammPanel.ProgramNumber Then
-                panelQbox.SelectedProgramNumber = boxprgrammPanel.ProgramNumber
+            If panelQbox.SelectedProgramNumber <> boxProgramPanel.ProgramNumber Then
+                panelQbox.SelectedProgramNumber = boxProgramPanel.ProgramNumber
             End If
         End If
     End Sub
 
     Private Sub panelProgram_TherapyItemDrop(ByVal sender As Object, ByVal item As ListViewItem)
-        Dim boxprgrammPanel As PanelProgram = CType(sender, PanelProgram)
+        Dim boxProgramPanel As PanelProgram = CType(sender, PanelProgram)
 
-        If Not boxprgrammPanel Is Nothing Then
+        If Not boxProgramPanel Is Nothing Then
             Dim pgm As ProgramItem
-            pgm = Me.cBoxPrograms.ProgramList(CType(sender, PanelProgram).ProgramNumber.ToString)
+            pgm = Me.cBoxPrograms.ProgramList(boxProgramPanel.ProgramNumber.ToString)
 
             If Not pgm Is Nothing And Not item Is Nothing And Not Me.cTherapies Is Nothing Then
                 Dim DropTherapy As TherapyItem

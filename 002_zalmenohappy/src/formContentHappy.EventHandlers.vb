@@ -195,7 +195,6 @@ Partial Public Class formContentHappy
             ' A drag starts only once the pointer leaves the rectangle stored at mouse down.
             ' MouseUp resets it to Empty, which stops further drags.
             If _dragBoxFromMouseDown <> Rectangle.Empty And Not _dragBoxFromMouseDown.Contains(e.X, e.Y) Then
-                Dim dropEffect As DragDropEffects
                 Try
                     If lvwTherapies.SelectedIndices.Count > 0 And Not _ItemUnderMouseToDrag Is Nothing Then
                         ' The selection is moved to the dragged item so that the selected row
@@ -205,7 +204,7 @@ Partial Public Class formContentHappy
                             lvwTherapies.SelectedIndices.Add(_ItemUnderMouseToDrag.Index)
                         End If
                     End If
-                    dropEffect = lvwTherapies.DoDragDrop(_ItemUnderMouseToDrag, DragDropEffects.Copy)
+                    lvwTherapies.DoDragDrop(_ItemUnderMouseToDrag, DragDropEffects.Copy)
                 Catch ex As Exception
 
                 End Try
@@ -382,9 +381,9 @@ Partial Public Class formContentHappy
                 If Not cUserLogin.ValidLogin Then
                     For i As Integer = 1 To cBoxPrograms.ProgramCount
                         If cBoxPrograms.ProgramList(i.ToString).UpdateStatus = ProgramItem.UpdateProgramStatus.update Then
-                            Dim ProgrammItem As ProgramItem = cBoxPrograms.ProgramList(i.ToString)
-                            If Not ProgrammItem.UpdateTherapy Is Nothing Then
-                                If ProgrammItem.UpdateTherapy.License = TherapyItem.LicenseType.obligatory Then
+                            Dim pItem As ProgramItem = cBoxPrograms.ProgramList(i.ToString)
+                            If Not pItem.UpdateTherapy Is Nothing Then
+                                If pItem.UpdateTherapy.License = TherapyItem.LicenseType.obligatory Then
                                     msgHandler.ShowMessage(MessageManager.MessageCode.msgError2006, , , , 100)
                                     RequestError = True
                                     logger.Debug("Cancel box update: valid login required")
@@ -604,12 +603,12 @@ Partial Public Class formContentHappy
             fwversion = ""
 
             msgTxt += "Programme:" & vbCrLf
-            Dim pstate As ProgramItem
+            Dim pItem As ProgramItem
             For i As Integer = 1 To cBoxPrograms.ProgramCount
                 msgTxt += "Programmplatz " & i.ToString & ": "
-                pstate = cBoxPrograms.ProgramList(i.ToString)
-                If pstate.CurrentStatus = ProgramItem.CurrentProgramStatus.used Then
-                    msgTxt += pstate.ExistingComment1 + " [" + pstate.ExistingComment2 + "]" & vbCrLf
+                pItem = cBoxPrograms.ProgramList(i.ToString)
+                If pItem.CurrentStatus = ProgramItem.CurrentProgramStatus.used Then
+                    msgTxt += pItem.ExistingComment1 + " [" + pItem.ExistingComment2 + "]" & vbCrLf
                 Else
                     msgTxt += "<leer>" & vbCrLf
                 End If
@@ -624,17 +623,17 @@ Partial Public Class formContentHappy
 
         Dim iScreen_Width As Integer
         Dim iScreen_Height As Integer
-        Dim iForm_Width As Integer
-        Dim iForm_Height As Integer
+        Dim iForm_Left As Integer
+        Dim iForm_Top As Integer
         Try
             iScreen_Width = Screen.PrimaryScreen.Bounds.Width
             iScreen_Height = Screen.PrimaryScreen.Bounds.Height
-            iForm_Width = iScreen_Width - Width
-            iForm_Height = iScreen_Height - Height
+            iForm_Left = iScreen_Width - Width
+            iForm_Top = iScreen_Height - Height
             ' Example: a screen 1920 wide and a form 800 wide give X = 560.
-            iForm_Width = CInt(iForm_Width / 2)
-            iForm_Height = CInt(iForm_Height / 2)
-            Location = New Point(iForm_Width, iForm_Height)
+            iForm_Left = CInt(iForm_Left / 2)
+            iForm_Top = CInt(iForm_Top / 2)
+            Location = New Point(iForm_Left, iForm_Top)
         Catch ex As Exception
 
         End Try
@@ -672,7 +671,7 @@ Partial Public Class formContentHappy
 
     End Function
 
-    Private Sub linkHelpHappySite_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles linkZalmenoHappySite.LinkClicked
+    Private Sub linkZalmenoHappySite_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles linkZalmenoHappySite.LinkClicked
 
         Try
             Process.Start(My.Resources.string108_UrlHappySite)
@@ -685,7 +684,7 @@ Partial Public Class formContentHappy
 
     Private Sub formContentHappy_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
 
-        Dim ActProgramm As Integer = 0
+        Dim programNumber As Integer = 0
 
         ' Only the exact TextBox type is excluded, so typing into a text box is not treated as
         ' slot selection.
@@ -694,18 +693,18 @@ Partial Public Class formContentHappy
             ' The keys 1 to 5 and the lowercase letters a to e select slots 1 to 5.
             Select Case e.KeyChar
                 Case Chr(49), Chr(97)
-                    ActProgramm = 1
+                    programNumber = 1
                 Case Chr(50), Chr(98)
-                    ActProgramm = 2
+                    programNumber = 2
                 Case Chr(51), Chr(99)
-                    ActProgramm = 3
+                    programNumber = 3
                 Case Chr(52), Chr(100)
-                    ActProgramm = 4
+                    programNumber = 4
                 Case Chr(53), Chr(101)
-                    ActProgramm = 5
+                    programNumber = 5
             End Select
-            If ActProgramm > 0 Then
-                cBoxPrograms.SelectProgram(ActProgramm)
+            If programNumber > 0 Then
+                cBoxPrograms.SelectProgram(programNumber)
                 e.Handled = True
             End If
         End If

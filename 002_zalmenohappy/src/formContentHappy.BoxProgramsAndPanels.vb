@@ -17,9 +17,9 @@ Partial Public Class formContentHappy
         Private _selected As ProgramItem = Nothing
 
         Public Enum SupportedBoxTypes As Byte
-            unknown = CInt(0)
-            medical = CInt(1)
-            enduser = CInt(2)
+            unknown = 0
+            medical = 1
+            enduser = 2
         End Enum
         Public Event SelectedProgramChanged(ByVal sender As Object, ByVal pItem As ProgramItem)
         Public Event ProgramUpdateStatusChanged(ByVal sender As Object, ByVal pItem As ProgramItem)
@@ -250,13 +250,13 @@ Partial Public Class formContentHappy
 
 #Region "state and events"
         Public Enum CurrentProgramStatus
-            empty = CInt(0)
-            used = CInt(1)
+            empty = 0
+            used = 1
         End Enum
         Public Enum UpdateProgramStatus
-            keep = CInt(0)
-            update = CInt(1)
-            delete = CInt(2)
+            keep = 0
+            update = 1
+            delete = 2
         End Enum
         Public Event UpdateStatusChanged(ByVal sender As Object)
         ''' <summary>
@@ -654,7 +654,7 @@ Partial Public Class formContentHappy
         Public Delegate Sub ProgramSelectionChangedEventHandler(ByVal sender As Object, ByVal e As EventArgs)
         Public Property SelectedProgramNumber() As Integer
             Get
-                ' _selectedProgramIndex starts at 0, so this reports 1 before anything is
+                ' _selectedProgramIndex starts at -1, so this reports 0 before anything is
                 ' selected.
                 Return _selectedProgramIndex + 1
             End Get
@@ -701,13 +701,13 @@ Partial Public Class formContentHappy
 
 #Region "private functions"
         Private Sub lnkProgram_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-            Dim lnkProgramTemp As LinkLabel = sender
+            Dim clickedLink As LinkLabel = sender
             Dim i As Integer = -1
 
             ' The clicked link is found by reference, and its index is also the index of the
             ' matching radio.
             For j As Integer = LBound(lnkProgram) To UBound(lnkProgram)
-                If lnkProgram(j) Is lnkProgramTemp Then
+                If lnkProgram(j) Is clickedLink Then
                     i = j
                     Exit For
                 End If
@@ -720,12 +720,12 @@ Partial Public Class formContentHappy
             End If
         End Sub
         Private Sub optProgram_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-            Dim optProgramTemp As RadioButton = sender
+            Dim changedOption As RadioButton = sender
             Dim i As Integer = -1
 
-            If optProgramTemp.Checked Then
+            If changedOption.Checked Then
                 For j As Integer = LBound(optProgram) To UBound(optProgram)
-                    If optProgram(j) Is optProgramTemp Then
+                    If optProgram(j) Is changedOption Then
                         i = j
                         Exit For
                     End If
