@@ -1,8 +1,6 @@
 #Region "Imports"
 Imports zalmeno
 Imports zalmeno.QBox
-Imports zalmeno.QBox.production
-Imports zalmeno.QBox.tools
 Imports zalmeno.QBox.QBox30
 #End Region
 

@@ -1,6 +1,4 @@
 #Region "Imports"
-Imports zalmeno.QBox.production
-Imports zalmeno.QBox.tools
 Imports zalmeno.QBox.QBox30
 #End Region
 
